@@ -10,12 +10,12 @@ Partial Module Common
     ''' Holds the VISIT_ID of the member's newest visit, as set by PopulateCheckinInfo. It is left
     ''' unchanged when the member has no visits.
     ''' </summary>
-    Public visitid As String
+    Public visitid As String = ""
     ''' <summary>
     ''' Note set by OkayToCheckin. It is empty for an active member and the override text for a
     ''' restricted one.
     ''' </summary>
-    Public oNotes As String
+    Public oNotes As String = ""
 
 
     ''' <summary>

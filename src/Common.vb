@@ -8,7 +8,7 @@ Partial Module Common
     Public profilearray(5000) As Profile
     Public wrkstnarray(5000) As Workstation
     Public colRemovedTabs As New Collection
-    Public paintflag As Integer = 1, onceflag As Integer = 0, visitid As String = "", oNotes As String = ""
+    Public paintflag As Integer = 1, onceflag As Integer = 0
     Public aflag As Boolean = False
     Public hidefromProfileflag As Boolean = False
     Public tickFlag As Integer = 0, keyFlag As Integer = 0, choiceFlag As Integer = 0
@@ -290,7 +290,7 @@ Partial Module Common
                                 Else
                                     marr = colstr
                                 End If
-                                Dim eD As String = DateAdd(DateInterval.Year, 1, marr).ToString("MM/dd/yyyy")
+                                Dim eD As String = DateAdd(DateInterval.Year, 1, CDate(marr)).ToString("MM/dd/yyyy")
                                 iQry1 += hdstr + ","
                                 If Transform(My.Settings.dtkey, "123") = "A" Then
                                     iQry2 += "#" + Convert.ToDateTime(marr) + "#,"
@@ -301,7 +301,7 @@ Partial Module Common
 
                                 If hdstr.ToLower.Contains("exp_date") = True Then
                                     If colstr.Trim.Length = 0 Then
-                                        eDate = DateAdd(DateInterval.Year, 1, marr).ToString("MM/dd/yyyy")
+                                        eDate = DateAdd(DateInterval.Year, 1, CDate(marr)).ToString("MM/dd/yyyy")
                                     Else
                                         eDate = colstr
                                     End If
