@@ -228,6 +228,7 @@ Partial Module Common
                 Dim fpath As String = obj3.Text.Trim
                 fpath = fpath.Substring(0, fpath.LastIndexOf("\") + 1)
                 sqlinsarraycount = 0
+                sqluparraycount = 0
                 ReDim sqlinsarray(num_rows)
                 ReDim sqluparray(num_rows)
                 For ie As Integer = 1 To num_rows
