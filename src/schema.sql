@@ -106,3 +106,5 @@ CREATE TABLE TBL_DEFAULTS (
 
 -- A new install signs in as Admin (password admin), with all rights.
 INSERT INTO TBL_WORKSTATION (WNAME, WPASS, DALL, DADMIN, DREPORTS, DIMPEXP) VALUES (N'Admin', N'admin', 1, 1, 1, 1);
+-- Its visits are checked out by hand (B_OPTION 0).
+INSERT INTO TBL_CHECK_OUT (WNAME, SWIPE, SOUND, B_OPTION) VALUES (N'Admin', 0, 0, 0);

@@ -181,7 +181,6 @@ Public Class MemberTests
 
     <Fact>
     Public Sub CheckInAndOutWriteTheVisit()
-        Exec("INSERT INTO TBL_CHECK_OUT (WNAME,SWIPE,SOUND,B_OPTION) VALUES ('Admin',0,0,0)")
         Dim id As Integer = AddMember("A1", "Lee", "Ann", New Date(1980, 1, 2), "Active", Date.Today.AddYears(1))
         Find(id)
         f.ComboBox3.Text = "Gym"
@@ -225,7 +224,7 @@ Public Class MemberTests
     <InlineData(3, 0, "", "", 2, -1)>
     <InlineData(0, 0, "", "", 2, -1)>
     Public Sub TheCheckOutRuleClosesAnOpenVisit(ByVal option1 As Integer, ByVal quantity As Integer, ByVal unit As String, ByVal cutoff As String, ByVal hoursAgo As Integer, ByVal closedAfter As Double)
-        Exec("INSERT INTO TBL_CHECK_OUT (WNAME,SWIPE,SOUND,B_OPTION,CQUAN,CUNIT,CHKTIME2) VALUES ('Admin',0,0,@p0,@p1,@p2,@p3)", option1, quantity, unit, cutoff)
+        Exec("UPDATE TBL_CHECK_OUT SET B_OPTION=@p0,CQUAN=@p1,CUNIT=@p2,CHKTIME2=@p3 WHERE WNAME='Admin'", option1, quantity, unit, cutoff)
         Dim id As Integer = AddMember("A1", "Lee", "Ann", New Date(1980, 1, 2), "Active", Date.Today.AddYears(1))
         Dim visitIn As Date = Date.Now.AddHours(-hoursAgo)
         visitIn = visitIn.AddTicks(-(visitIn.Ticks Mod TimeSpan.TicksPerSecond))
