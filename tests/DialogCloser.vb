@@ -5,12 +5,10 @@ Public Class DialogCloser
     Implements IDisposable
 
     Private WithEvents timer As New Timer With {.Interval = 200, .Enabled = True}
-    Public Shown As Integer
 
     Private Sub Tick(sender As Object, e As EventArgs) Handles timer.Tick
         For Each form As Form In Application.OpenForms.Cast(Of Form).ToArray()
             If form.Modal Then
-                Shown += 1
                 form.Close()
             End If
         Next
