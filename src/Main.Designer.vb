@@ -108,6 +108,7 @@ Partial Class Main
         Me.Label12 = New System.Windows.Forms.Label()
         Me.Label8 = New System.Windows.Forms.Label()
         Me.Button16 = New System.Windows.Forms.Button()
+        Me.Button17 = New System.Windows.Forms.Button()
         Me.Button1 = New System.Windows.Forms.Button()
         Me.Button9 = New System.Windows.Forms.Button()
         Me.Button56 = New System.Windows.Forms.Button()
@@ -956,6 +957,19 @@ Partial Class Main
         Me.Button16.Text = "Search"
         Me.Button16.UseVisualStyleBackColor = False
         '
+        'Button17
+        '
+        Me.Button17.BackColor = System.Drawing.Color.RoyalBlue
+        Me.Button17.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.Button17.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Button17.ForeColor = System.Drawing.Color.WhiteSmoke
+        Me.Button17.Location = New System.Drawing.Point(1030, 362)
+        Me.Button17.Name = "Button17"
+        Me.Button17.Size = New System.Drawing.Size(65, 24)
+        Me.Button17.TabIndex = 61
+        Me.Button17.Text = "Next"
+        Me.Button17.UseVisualStyleBackColor = False
+        '
         'Button1
         '
         Me.Button1.BackColor = System.Drawing.Color.RoyalBlue
@@ -1225,6 +1239,7 @@ Partial Class Main
         Me.Controls.Add(Me.Button16)
         Me.Controls.Add(Me.Label8)
         Me.Controls.Add(Me.Label12)
+        Me.Controls.Add(Me.Button17)
         Me.Controls.Add(Me.Label5)
         Me.Controls.Add(Me.RedBox)
         Me.Controls.Add(Me.Label92)
@@ -1409,6 +1424,7 @@ Partial Class Main
     Friend WithEvents Label12 As System.Windows.Forms.Label
     Friend WithEvents Label8 As System.Windows.Forms.Label
     Friend WithEvents Button16 As System.Windows.Forms.Button
+    Friend WithEvents Button17 As System.Windows.Forms.Button
     Friend WithEvents Button1 As System.Windows.Forms.Button
     Friend WithEvents Button9 As System.Windows.Forms.Button
     Friend WithEvents Button56 As System.Windows.Forms.Button

@@ -149,6 +149,20 @@ Public Class Main
         PictureBox2.Image = PhotoImage(p.Image2)
         Label92.Visible = PictureBox2.Image Is Nothing
         Label5.Text = p.MEMBERAUTH.ToUpper
+        ' The colours that DetermineExpDate gives each status, without saving.
+        Select Case Label5.Text
+            Case "ACTIVE"
+                Label5.ForeColor = Color.RoyalBlue
+                RedBox.Visible = False
+            Case "RESTRICTED"
+                Label5.ForeColor = Color.Firebrick
+                RedBox.BackColor = Color.Firebrick
+                RedBox.Visible = True
+            Case "INACTIVE"
+                Label5.ForeColor = Color.Pink
+                RedBox.BackColor = Color.Pink
+                RedBox.Visible = True
+        End Select
         Label12.Text = "(" & (i + 1).ToString & " of " & profileCount.ToString & ")"
         ' The history and the visit belong to the member shown.
         RichTextBox2.Text = ""
@@ -156,6 +170,14 @@ Public Class Main
         PopulateCheckinInfo(txtID.Text.Trim, Me)
         DetermineCheckinoutStatus(Me)
         DetermineExpDate(Me, 2)
+    End Sub
+
+    ''' <summary>
+    ''' Shows the next match of the last search, and the first again after the last one.
+    ''' </summary>
+    Private Sub Button17_Click(sender As Object, e As EventArgs) Handles Button17.Click
+        If profileCount < 2 Then Exit Sub
+        ShowProfile(CInt(Label12.Text.Trim.Split(" ")(0).TrimStart("(").Trim) Mod profileCount)
     End Sub
 
     Public Sub ClearTrack()
@@ -192,7 +214,7 @@ Public Class Main
 
     Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Click
         If OkayToCheckin(Me) Then
-            SaveVisit(Me, True)
+            If SaveVisit(Me, True) Then sbStatusLabel1.Text = ""
             PopulateCheckinInfo(txtID.Text.Trim, Me)
             DetermineCheckinoutStatus(Me)
             If PlayCheckinSound() Then Beep()

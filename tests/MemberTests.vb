@@ -59,9 +59,10 @@ Public Class MemberTests
     End Sub
 
     <Fact>
-    Public Sub ANameSearchShowsTheFirstOfItsMatches()
+    Public Sub ANameSearchShowsItsMatchesInTurn()
         Dim first As Integer = AddMember("A1", "Lee", "Ann", New Date(1980, 1, 2), "Active", Date.Today.AddYears(1))
-        AddMember("A2", "Lee", "Ann", New Date(1990, 5, 6), "Active", Date.Today.AddYears(1))
+        Dim second As Integer = AddMember("A2", "Lee", "Ann", New Date(1990, 5, 6), "Active", Date.Today.AddYears(1))
+        Exec("INSERT INTO TBL_VISIT_HISTORY (MEMBER_ID,VISIT_IN,VISIT_OUT,VISIT_NOTE) VALUES (@p0,@p1,@p1,'')", second, Date.Today.AddDays(-3))
         f.txtLname.Text = "Lee"
         f.txtFname.Text = "Ann"
         f.Button16.PerformClick()
@@ -70,6 +71,21 @@ Public Class MemberTests
         Assert.Equal(first.ToString, f.txtID.Text)
         Assert.Equal("A1", f.TextBox40.Text)
         Assert.Equal("01/02/1980", f.txtDob.Text)
+        Assert.Equal("", f.RichTextBox2.Text)
+
+        f.Button17.PerformClick()
+        Assert.Equal("(2 of 2)", f.Label12.Text)
+        Assert.Equal(second.ToString, f.txtID.Text)
+        Assert.Equal("05/06/1990", f.txtDob.Text)
+        Assert.StartsWith("[", f.RichTextBox2.Text)
+        f.TextBox10.Text = "Paris"
+        f.Button1.PerformClick()
+        Assert.Equal("Paris", Query("SELECT CITY FROM TBL_MEMBERS WHERE MEMBER_ID=@p0", second).Rows(0)(0))
+
+        f.Button17.PerformClick()
+        Assert.Equal("(1 of 2)", f.Label12.Text)
+        Assert.Equal(first.ToString, f.txtID.Text)
+        Assert.Equal("", f.RichTextBox2.Text)
     End Sub
 
     <Fact>
@@ -201,15 +217,24 @@ Public Class MemberTests
 
     <Fact>
     Public Sub ARestrictedMemberChecksInOnlyWithTheOverride()
+        Dim active As Integer = AddMember("A0", "Kim", "Bo", New Date(1980, 1, 2), "Active", Date.Today.AddYears(1))
         Dim id As Integer = AddMember("A1", "Lee", "Ann", New Date(1980, 1, 2), "Restricted", Date.Today.AddYears(1))
+        Find(active)
         Find(id)
         Assert.Equal("RESTRICTED", f.Label5.Text)
+        Assert.Equal(Color.Firebrick, f.Label5.ForeColor)
+        Assert.True(f.RedBox.Visible)
         f.Button9.PerformClick()
         Assert.Equal("This member cannot check in.", f.sbStatusLabel1.Text)
         Assert.Equal(0, Query("SELECT * FROM TBL_VISIT_HISTORY").Rows.Count)
         f.CheckBox1.Checked = True
         f.Button9.PerformClick()
         Assert.Equal("Overriden to checkin user.", Query("SELECT * FROM TBL_VISIT_HISTORY").Rows(0)("VISIT_NOTE"))
+        Assert.NotEqual("This member cannot check in.", f.sbStatusLabel1.Text)
+        ' Shown after the Restricted member, an Active one has its own colours.
+        Find(active)
+        Assert.Equal(Color.RoyalBlue, f.Label5.ForeColor)
+        Assert.False(f.RedBox.Visible)
     End Sub
 
     ''' <summary>
