@@ -163,14 +163,14 @@ Partial Module Common
                                 ' A visible imgClient2 must hold an image. Calling Save on Nothing
                                 ' throws, and the method returns False.
                                 frm.imgClient2.Image.Save(m, System.Drawing.Imaging.ImageFormat.Jpeg)
-                                Dim b As Byte() = m.GetBuffer
+                                Dim b As Byte() = m.ToArray
                                 ' @photo has to be added before @photo2 because PHOTO_1 comes
                                 ' before PHOTO_2 in the statement.
                                 del_cmd.Parameters.Add("@photo", OleDbType.Binary).Value = b
                                 ' The size check comes before the image is cached, so a rejected
                                 ' image changes neither the database nor profilearray. Exit
                                 ' Function here returns False. The limit is 1000000 bytes,
-                                ' measured on the array from GetBuffer.
+                                ' measured on the encoded image.
                                 If b.Length > 1000000 Then
                                     MsgBox("This image is too large. Images must be less than 1 Mb.")
                                     Exit Function
@@ -187,7 +187,7 @@ Partial Module Common
                             If Not frm.PictureBox2.Image Is Nothing Then
                                 Dim m2 As New MemoryStream
                                 frm.PictureBox2.Image.Save(m2, System.Drawing.Imaging.ImageFormat.Jpeg)
-                                Dim b2 As Byte() = m2.GetBuffer
+                                Dim b2 As Byte() = m2.ToArray
                                 del_cmd.Parameters.Add("@photo2", OleDbType.Binary).Value = b2
                                 If profileCount > 1 Then
                                     Dim cnt As Integer = CInt(frm.Label12.Text.Trim.Split(" ")(0).TrimStart("(").Trim) - 1
@@ -439,7 +439,7 @@ Partial Module Common
                                 If frm.imgClient2.Visible = True Then
                                     Dim m As New MemoryStream
                                     frm.imgClient2.Image.Save(m, System.Drawing.Imaging.ImageFormat.Jpeg)
-                                    Dim b As Byte() = m.GetBuffer
+                                    Dim b As Byte() = m.ToArray
                                     del_cmd.Parameters.Add("@photo", SqlDbType.Binary).Value = b
                                     ' Same rule as in the Access branch: when this check fails,
                                     ' nothing is executed or cached, and the method returns False.
@@ -455,7 +455,7 @@ Partial Module Common
                                 If Not frm.PictureBox2.Image Is Nothing Then
                                     Dim m2 As New MemoryStream
                                     frm.PictureBox2.Image.Save(m2, System.Drawing.Imaging.ImageFormat.Jpeg)
-                                    Dim b2 As Byte() = m2.GetBuffer
+                                    Dim b2 As Byte() = m2.ToArray
                                     del_cmd.Parameters.Add("@photo2", SqlDbType.Binary).Value = b2
                                     If profileCount > 1 Then
                                         Dim cnt As Integer = CInt(frm.Label12.Text.Trim.Split(" ")(0).TrimStart("(").Trim) - 1

@@ -137,6 +137,8 @@ Partial Module Common
                           End If
                         End If
 
+                        ' A quote inside the value is doubled, as CSV asks.
+                        picdata = picdata.Replace(Chr(34), Chr(34) & Chr(34))
                         If X = flds.Count - 1 Then
                           data &= Chr(34) & picdata & Chr(34)
                         Else
@@ -265,6 +267,7 @@ Partial Module Common
                               End If
                             End If
 
+                            picdata = picdata.Replace(Chr(34), Chr(34) & Chr(34))
                             If X = flds.Count - 1 Then
                               data &= Chr(34) & picdata & Chr(34)
                             Else

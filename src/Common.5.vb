@@ -67,14 +67,14 @@ Partial Module Common
                                 Dim image2 As Drawing.Image = frm.imgClient2.Image
                                 Dim memoryStreamClient As MemoryStream = New MemoryStream()
                                 image2.Save(memoryStreamClient, Drawing.Imaging.ImageFormat.Jpeg)
-                                Dim imagedata2 As Byte() = memoryStreamClient.GetBuffer()
+                                Dim imagedata2 As Byte() = memoryStreamClient.ToArray()
                                 cmd_db.Parameters.Add("@photo", OleDbType.Binary).Value = imagedata2
                             End If
                             If frm.PictureBox2.Image Is Nothing = False Then
                                 Dim image2 As Drawing.Image = frm.PictureBox2.Image
                                 Dim memoryStreamClient As MemoryStream = New MemoryStream()
                                 image2.Save(memoryStreamClient, Drawing.Imaging.ImageFormat.Jpeg)
-                                Dim imagedata2 As Byte() = memoryStreamClient.GetBuffer()
+                                Dim imagedata2 As Byte() = memoryStreamClient.ToArray()
                                 cmd_db.Parameters.Add("@photo2", OleDbType.Binary).Value = imagedata2
                             End If
 
@@ -155,14 +155,14 @@ Partial Module Common
                                     Dim image2 As Drawing.Image = frm.imgClient2.Image
                                     Dim memoryStreamClient As MemoryStream = New MemoryStream()
                                     image2.Save(memoryStreamClient, Drawing.Imaging.ImageFormat.Jpeg)
-                                    Dim imagedata2 As Byte() = memoryStreamClient.GetBuffer()
+                                    Dim imagedata2 As Byte() = memoryStreamClient.ToArray()
                                     cmd_db.Parameters.Add("@photo", SqlDbType.Binary).Value = imagedata2
                                 End If
                                 If frm.PictureBox2.Image Is Nothing = False Then
                                     Dim image2 As Drawing.Image = frm.PictureBox2.Image
                                     Dim memoryStreamClient As MemoryStream = New MemoryStream()
                                     image2.Save(memoryStreamClient, Drawing.Imaging.ImageFormat.Jpeg)
-                                    Dim imagedata2 As Byte() = memoryStreamClient.GetBuffer()
+                                    Dim imagedata2 As Byte() = memoryStreamClient.ToArray()
                                     cmd_db.Parameters.Add("@photo2", SqlDbType.Binary).Value = imagedata2
                                 End If
 

@@ -7,8 +7,8 @@ Partial Module Common
 
 
     ''' <summary>
-    ''' Holds the VISIT_ID of the member's newest visit, as set by PopulateCheckinInfo. It is left
-    ''' unchanged when the member has no visits.
+    ''' Holds the VISIT_ID of the member's newest visit, as set by PopulateCheckinInfo. It is empty
+    ''' when the member has no visits.
     ''' </summary>
     Public visitid As String = ""
     ''' <summary>
@@ -286,8 +286,8 @@ Partial Module Common
                             MyCommand2 = New OleDbCommand(sSql, MyConnection2)
                             MyCommand2.Parameters.AddWithValue("@id", id)
                             MyReader2 = MyCommand2.ExecuteReader()
-                            ' With no visits for this id, RichTextBox2, visitid and the two
-                            ' buttons all keep what they showed before.
+                            ' With no visits for this id, RichTextBox2 and visitid are cleared,
+                            ' and the two buttons keep what they showed before.
                             If MyReader2.HasRows Then
                                 Dim oIndex As Integer = 0
                                 Dim oContent As String = ""
@@ -367,7 +367,9 @@ Partial Module Common
                                     End If
                                 End While
                                 obj.RichTextBox2.Text = oContent
-
+                            Else
+                                obj.RichTextBox2.Text = ""
+                                visitid = ""
                             End If
                             MyReader2.Close()
                             MyConnection2.Close()
@@ -491,7 +493,9 @@ Partial Module Common
                                         End If
                                     End While
                                     obj.RichTextBox2.Text = oContent
-
+                                Else
+                                    obj.RichTextBox2.Text = ""
+                                    visitid = ""
                                 End If
                                 MyReader3.Close()
                                 MyConnection4.Close()
@@ -727,11 +731,11 @@ Partial Module Common
                     ' A Restricted member is never switched to Inactive here, whatever the expiry
                     ' date.
                     If (obj.ComboBox10.Text <> "Restricted") Then
-                        ' Formatting to a date string and converting back drops the time of day,
-                        ' so the comparison is by day only. An expiry equal to today therefore
-                        ' already counts as expired.
-                        Dim oDT1 As Date = Convert.ToDateTime(obj.MaskedTextBox2.Text).ToString("MM/dd/yyyy")
-                        Dim oDT2 As Date = DateTime.Now.ToString("MM/dd/yyyy")
+                        ' The expiry is month first, as the form writes it, in any culture. The
+                        ' comparison is by day only, so an expiry equal to today already counts
+                        ' as expired.
+                        Dim oDT1 As Date = Convert.ToDateTime(obj.MaskedTextBox2.Text, Globalization.CultureInfo.InvariantCulture).Date
+                        Dim oDT2 As Date = Date.Today
                         If (oDT1 <= oDT2) Then
                             obj.ComboBox10.Text = "Inactive"
                             obj.Label5.Text = "INACTIVE"

@@ -103,8 +103,9 @@ Partial Module Common
                                                             ' period), not the current time. In the example
                                                             ' above it is 09:45:00 even if the check runs at
                                                             ' noon.
-                                                            Dim updsql As String = "Update TBL_VISIT_HISTORY Set VISIT_OUT='" & Convert.ToDateTime(Convert.ToDateTime(cin).ToString).AddMinutes(CType(cquan, Integer)).ToString & "' WHERE VISIT_ID=?"
+                                                            Dim updsql As String = "Update TBL_VISIT_HISTORY Set VISIT_OUT=? WHERE VISIT_ID=?"
                                                             Dim Cmd = New OleDb.OleDbCommand(updsql, newconn)
+                                                            Cmd.Parameters.AddWithValue("@visitout", Convert.ToDateTime(Convert.ToDateTime(cin).ToString).AddMinutes(CType(cquan, Integer)))
                                                             Cmd.Parameters.AddWithValue("@visitid", visitid)
                                                             Cmd.ExecuteNonQuery()
                                                             newconn.Close()
@@ -129,8 +130,9 @@ Partial Module Common
                                                         newconn.ConnectionString = newconstr
                                                         newconn.Open()
                                                         If newconn.State = 1 Then
-                                                            Dim updsql As String = "Update TBL_VISIT_HISTORY Set VISIT_OUT='" & Convert.ToDateTime(Convert.ToDateTime(cin).ToString).AddHours(CType(cquan, Integer)).ToString & "' WHERE VISIT_ID=?"
+                                                            Dim updsql As String = "Update TBL_VISIT_HISTORY Set VISIT_OUT=? WHERE VISIT_ID=?"
                                                             Dim Cmd = New OleDb.OleDbCommand(updsql, newconn)
+                                                            Cmd.Parameters.AddWithValue("@visitout", Convert.ToDateTime(Convert.ToDateTime(cin).ToString).AddHours(CType(cquan, Integer)))
                                                             Cmd.Parameters.AddWithValue("@visitid", visitid)
                                                             Cmd.ExecuteNonQuery()
                                                             newconn.Close()
@@ -153,8 +155,9 @@ Partial Module Common
                                                         newconn.ConnectionString = newconstr
                                                         newconn.Open()
                                                         If newconn.State = 1 Then
-                                                            Dim updsql As String = "Update TBL_VISIT_HISTORY Set VISIT_OUT='" & Convert.ToDateTime(Convert.ToDateTime(cin).ToString).AddSeconds(CType(cquan, Integer)).ToString & "' WHERE VISIT_ID=?"
+                                                            Dim updsql As String = "Update TBL_VISIT_HISTORY Set VISIT_OUT=? WHERE VISIT_ID=?"
                                                             Dim Cmd = New OleDb.OleDbCommand(updsql, newconn)
+                                                            Cmd.Parameters.AddWithValue("@visitout", Convert.ToDateTime(Convert.ToDateTime(cin).ToString).AddSeconds(CType(cquan, Integer)))
                                                             Cmd.Parameters.AddWithValue("@visitid", visitid)
                                                             Cmd.ExecuteNonQuery()
                                                             newconn.Close()
@@ -172,14 +175,14 @@ Partial Module Common
                                                 ' cut-off. It must parse as a time, or the method
                                                 ' ends at the comparison below.
                                                 Dim ctime As String = chkReader("CHKTIME2").ToString.Trim
-                                                ' Only calendar days are compared here. A visit from
-                                                ' an earlier day is closed at the cut-off on its own
-                                                ' check-in day, whatever the current time. Example:
-                                                ' checked in at 16:00 with a cut-off of 18:00 and
-                                                ' checked the next morning, it gets VISIT_OUT 18:00
-                                                ' on the check-in day.
-                                                If CDate(Date.Now.ToString("MM/dd/yyyy")) > CDate(Convert.ToDateTime(cin).ToString("MM/dd/yyyy")) Then
-                                                    Dim [cdate] As String = Convert.ToDateTime(cin).ToString("MM/dd/yyyy") & " " & ctime
+                                                ' A visit from an earlier day is closed at the first
+                                                ' cut-off after its check-in, once that has passed.
+                                                ' Example: checked in at 16:00 with a cut-off of 18:00
+                                                ' and checked the next morning, it gets VISIT_OUT 18:00
+                                                ' on the check-in day; checked in at 19:00, it gets
+                                                ' 18:00 on the next day.
+                                                If Date.Today > Convert.ToDateTime(cin).Date AndAlso Date.Now > CutoffOf(cin, ctime) Then
+                                                    Dim [cdate] As Date = CutoffOf(cin, ctime)
                                                     Dim newconn As OleDb.OleDbConnection
                                                     Dim newconstr As String
                                                     newconn = New System.Data.OleDb.OleDbConnection
@@ -187,8 +190,9 @@ Partial Module Common
                                                     newconn.ConnectionString = newconstr
                                                     newconn.Open()
                                                     If newconn.State = 1 Then
-                                                        Dim updsql As String = "Update TBL_VISIT_HISTORY Set VISIT_OUT='" & Convert.ToDateTime([cdate]).ToString & "' WHERE VISIT_ID=?"
+                                                        Dim updsql As String = "Update TBL_VISIT_HISTORY Set VISIT_OUT=? WHERE VISIT_ID=?"
                                                         Dim Cmd = New OleDb.OleDbCommand(updsql, newconn)
+                                                        Cmd.Parameters.AddWithValue("@visitout", [cdate])
                                                         Cmd.Parameters.AddWithValue("@visitid", visitid)
                                                         Cmd.ExecuteNonQuery()
                                                         newconn.Close()
@@ -197,7 +201,8 @@ Partial Module Common
                                                     obj.Button9.Visible = True
                                                     obj.Button56.Visible = False
                                                 Else
-                                                    ' This is a same-day visit. Each side parses a
+                                                    ' This is a same-day visit, or one begun after the
+                                                    ' previous day's cut-off. Each side parses a
                                                     ' time-only string, so both get today's date and
                                                     ' only the times of day are compared.
                                                     ' ToShortTimeString drops the seconds.
@@ -209,7 +214,7 @@ Partial Module Common
                                                             ' The recorded check-out is the cut-off on the
                                                             ' check-in date. Example: check-in at 14:20 with a
                                                             ' cut-off of 17:00 gives 17:00 that day.
-                                                            Dim [cdate] As String = Convert.ToDateTime(cin).ToString("MM/dd/yyyy") & " " & ctime
+                                                            Dim [cdate] As Date = CutoffOf(cin, ctime)
                                                             Dim newconn As OleDb.OleDbConnection
                                                             Dim newconstr As String
                                                             newconn = New System.Data.OleDb.OleDbConnection
@@ -217,8 +222,9 @@ Partial Module Common
                                                             newconn.ConnectionString = newconstr
                                                             newconn.Open()
                                                             If newconn.State = 1 Then
-                                                                Dim updsql As String = "Update TBL_VISIT_HISTORY Set VISIT_OUT='" & Convert.ToDateTime([cdate]).ToString & "' WHERE VISIT_ID=?"
+                                                                Dim updsql As String = "Update TBL_VISIT_HISTORY Set VISIT_OUT=? WHERE VISIT_ID=?"
                                                                 Dim Cmd = New OleDb.OleDbCommand(updsql, newconn)
+                                                                Cmd.Parameters.AddWithValue("@visitout", [cdate])
                                                                 Cmd.Parameters.AddWithValue("@visitid", visitid)
                                                                 Cmd.ExecuteNonQuery()
                                                                 newconn.Close()
@@ -355,8 +361,9 @@ Partial Module Common
                                                             newconn.ConnectionString = chkdet
                                                             newconn.Open()
                                                             If newconn.State = 1 Then
-                                                                Dim updsql As String = "Update [" & sschecksvr & "].[dbo].[TBL_VISIT_HISTORY] Set VISIT_OUT='" & Convert.ToDateTime(Convert.ToDateTime(cin).ToString).AddMinutes(CType(cquan, Integer)).ToString & "' WHERE VISIT_ID=@visitid"
+                                                                Dim updsql As String = "Update [" & sschecksvr & "].[dbo].[TBL_VISIT_HISTORY] Set VISIT_OUT=@visitout WHERE VISIT_ID=@visitid"
                                                                 Dim Cmd = New SqlClient.SqlCommand(updsql, newconn)
+                                                                Cmd.Parameters.AddWithValue("@visitout", Convert.ToDateTime(Convert.ToDateTime(cin).ToString).AddMinutes(CType(cquan, Integer)))
                                                                 Cmd.Parameters.AddWithValue("@visitid", visitid)
                                                                 Cmd.ExecuteNonQuery()
                                                                 newconn.Close()
@@ -377,8 +384,9 @@ Partial Module Common
                                                             newconn.ConnectionString = chkdet
                                                             newconn.Open()
                                                             If newconn.State = 1 Then
-                                                                Dim updsql As String = "Update [" & sschecksvr & "].[dbo].[TBL_VISIT_HISTORY] Set VISIT_OUT='" & Convert.ToDateTime(Convert.ToDateTime(cin).ToString).AddHours(CType(cquan, Integer)).ToString & "' WHERE VISIT_ID=@visitid"
+                                                                Dim updsql As String = "Update [" & sschecksvr & "].[dbo].[TBL_VISIT_HISTORY] Set VISIT_OUT=@visitout WHERE VISIT_ID=@visitid"
                                                                 Dim Cmd = New SqlClient.SqlCommand(updsql, newconn)
+                                                                Cmd.Parameters.AddWithValue("@visitout", Convert.ToDateTime(Convert.ToDateTime(cin).ToString).AddHours(CType(cquan, Integer)))
                                                                 Cmd.Parameters.AddWithValue("@visitid", visitid)
                                                                 Cmd.ExecuteNonQuery()
                                                                 newconn.Close()
@@ -397,8 +405,9 @@ Partial Module Common
                                                             newconn.ConnectionString = chkdet
                                                             newconn.Open()
                                                             If newconn.State = 1 Then
-                                                                Dim updsql As String = "Update [" & sschecksvr & "].[dbo].[TBL_VISIT_HISTORY] Set VISIT_OUT='" & Convert.ToDateTime(Convert.ToDateTime(cin).ToString).AddSeconds(CType(cquan, Integer)).ToString & "' WHERE VISIT_ID=@visitid"
+                                                                Dim updsql As String = "Update [" & sschecksvr & "].[dbo].[TBL_VISIT_HISTORY] Set VISIT_OUT=@visitout WHERE VISIT_ID=@visitid"
                                                                 Dim Cmd = New SqlClient.SqlCommand(updsql, newconn)
+                                                                Cmd.Parameters.AddWithValue("@visitout", Convert.ToDateTime(Convert.ToDateTime(cin).ToString).AddSeconds(CType(cquan, Integer)))
                                                                 Cmd.Parameters.AddWithValue("@visitid", visitid)
                                                                 Cmd.ExecuteNonQuery()
                                                                 newconn.Close()
@@ -415,16 +424,17 @@ Partial Module Common
                                                     Dim ctime As String = chkReader("CHKTIME2").ToString.Trim
                                                     ' This follows the same cut-off rule as the file
                                                     ' branch: a visit from an earlier day closes at the
-                                                    ' cut-off on its check-in day.
-                                                    If CDate(Date.Now.ToString("MM/dd/yyyy")) > CDate(Convert.ToDateTime(cin).ToString("MM/dd/yyyy")) Then
-                                                        Dim [cdate] As String = Convert.ToDateTime(cin).ToString("MM/dd/yyyy") & " " & ctime
+                                                    ' first cut-off after its check-in.
+                                                    If Date.Today > Convert.ToDateTime(cin).Date AndAlso Date.Now > CutoffOf(cin, ctime) Then
+                                                        Dim [cdate] As Date = CutoffOf(cin, ctime)
                                                         Dim newconn As SqlClient.SqlConnection
                                                         newconn = New SqlClient.SqlConnection
                                                         newconn.ConnectionString = chkdet
                                                         newconn.Open()
                                                         If newconn.State = 1 Then
-                                                            Dim updsql As String = "Update [" & sschecksvr & "].[dbo].[TBL_VISIT_HISTORY] Set VISIT_OUT='" & Convert.ToDateTime([cdate]).ToString & "' WHERE VISIT_ID=@visitid"
+                                                            Dim updsql As String = "Update [" & sschecksvr & "].[dbo].[TBL_VISIT_HISTORY] Set VISIT_OUT=@visitout WHERE VISIT_ID=@visitid"
                                                             Dim Cmd = New SqlClient.SqlCommand(updsql, newconn)
+                                                            Cmd.Parameters.AddWithValue("@visitout", [cdate])
                                                             Cmd.Parameters.AddWithValue("@visitid", visitid)
                                                             Cmd.ExecuteNonQuery()
                                                             newconn.Close()
@@ -438,14 +448,15 @@ Partial Module Common
                                                             ' cut-off stays open, and the buttons are left
                                                             ' unchanged.
                                                             If Convert.ToDateTime(Convert.ToDateTime(cin).ToShortTimeString) < Convert.ToDateTime(ctime) Then
-                                                                Dim [cdate] As String = Convert.ToDateTime(cin).ToString("MM/dd/yyyy") & " " & ctime
+                                                                Dim [cdate] As Date = CutoffOf(cin, ctime)
                                                                 Dim newconn As SqlClient.SqlConnection
                                                                 newconn = New SqlClient.SqlConnection
                                                                 newconn.ConnectionString = chkdet
                                                                 newconn.Open()
                                                                 If newconn.State = 1 Then
-                                                                    Dim updsql As String = "Update [" & sschecksvr & "].[dbo].[TBL_VISIT_HISTORY] Set VISIT_OUT='" & Convert.ToDateTime([cdate]).ToString & "' WHERE VISIT_ID=@visitid"
+                                                                    Dim updsql As String = "Update [" & sschecksvr & "].[dbo].[TBL_VISIT_HISTORY] Set VISIT_OUT=@visitout WHERE VISIT_ID=@visitid"
                                                                     Dim Cmd = New SqlClient.SqlCommand(updsql, newconn)
+                                                                    Cmd.Parameters.AddWithValue("@visitout", [cdate])
                                                                     Cmd.Parameters.AddWithValue("@visitid", visitid)
                                                                     Cmd.ExecuteNonQuery()
                                                                     newconn.Close()
@@ -491,4 +502,14 @@ Partial Module Common
             End If
         Catch : End Try
     End Sub
+
+    ''' <summary>
+    ''' The cut-off ctime that closes a visit checked in at cin: on the check-in day, or on the
+    ''' next day for a visit begun after the cut-off.
+    ''' </summary>
+    Private Function CutoffOf(ByVal cin As String, ByVal ctime As String) As Date
+        Dim cutoff As Date = Convert.ToDateTime(cin).Date + Convert.ToDateTime(ctime).TimeOfDay
+        If cutoff < Convert.ToDateTime(cin) Then cutoff = cutoff.AddDays(1)
+        Return cutoff
+    End Function
 End Module

@@ -194,13 +194,15 @@ Partial Module Common
                         If ii <> num_cols Then
                             num_cols = 0
                             num_rows = 0
+                            sr.Close()
                             Exit Sub
                         End If
                         For j = 0 To ii
                             If Left(r(j).Trim, 1) = """" And Right(r(j).Trim, 1) = """" Then
                                 r(j) = Trim(Mid(r(j).Trim, 2, Len(r(j).Trim) - 2))
                             End If
-                            strfilearray(i, j) = r(j).Trim
+                            ' Each blank line above moves the row up one, so no empty row stays.
+                            strfilearray(i - (UBound(vals) - num_rows), j) = r(j).Trim
                         Next
                     Else
                         num_rows -= 1
@@ -302,7 +304,9 @@ Partial Module Common
 
                                 If hdstr.ToLower.Contains("exp_date") = True Then
                                     If colstr.Trim.Length = 0 Then
-                                        eDate = DateAdd(DateInterval.Year, 1, CDate(marr)).ToString("MM/dd/yyyy")
+                                        ' A year after the enroll date, or after today when that is not read yet.
+                                        eDate = DateAdd(DateInterval.Year, 1, If(marr.Length = 0, Date.Now, CDate(marr))).ToString("MM/dd/yyyy")
+                                        colstr = eDate
                                     Else
                                         eDate = colstr
                                     End If
@@ -381,7 +385,7 @@ Partial Module Common
                                             iQry2 += "'" + Convert.ToDateTime(colstr) + "',"
                                         End If
                                     Else
-                                        iQry2 += ","
+                                        iQry2 += "NULL,"
                                     End If
                                 ElseIf hdstr.ToLower.Contains("aux_id") Then
                                     iQry2 += "'" + colstr.Trim.ToUpper + "',"
@@ -485,7 +489,7 @@ Partial Module Common
             End If
 
 
-            If csvcolsstr.IndexOf("1-1") = -1 Then
+            If ("," & csvcolsstr.Replace(" ", "") & ",").IndexOf(",1-1,") = -1 Then
                 Return "It is required to map the Aux ID field to the first field(ID) of the CSV columns listbox."
             End If
 
@@ -540,7 +544,7 @@ Partial Module Common
             If obj2.SelectedIndex > -1 And obj3.SelectedIndex > -1 Then
                 Dim lstr As String = (obj2.SelectedIndex + 1).ToString + "-" + (obj3.SelectedIndex + 1).ToString
                 If csvcolsstr.Length > 0 Then
-                    If csvcolsstr.IndexOf(lstr) = -1 Then
+                    If ("," & csvcolsstr & ",").IndexOf("," & lstr & ",") = -1 Then
                         If SubStringCount(csvcolsstr, obj2.SelectedIndex + 1, 0) = 0 And SubStringCount(csvcolsstr, obj3.SelectedIndex + 1, 1) = 0 Then
                             csvcolsstr += "," + lstr
                             obj1.Text = csvcolsstr

@@ -3,15 +3,16 @@ Imports System.Text
 
 Module CsvExport
     ''' <summary>
-    ''' Writes the column headers and then one line per item, joining Text values with commas. Any
-    ''' exception, such as an unwritable path, returns False. An existing file is overwritten.
+    ''' Writes the column headers and then one line per item, joining Text values with commas; a
+    ''' value that holds a comma, a quote or a line break is quoted. Any exception, such as an
+    ''' unwritable path, returns False. An existing file is overwritten.
     ''' </summary>
     Public Function ExportToCsv(WorkingFile As String, lv As ListView) As Boolean
         Try
             Dim line As StringBuilder = New StringBuilder()
             Dim head As String = String.Empty
             For i As Integer = 0 To lv.Columns.Count - 1
-                head += String.Format("{0},", lv.Columns(i).Text)
+                head += String.Format("{0},", CsvField(lv.Columns(i).Text))
             Next
             ' Drops the trailing comma. With zero columns head is empty, Substring(0, -1) throws,
             ' and the function returns False.
@@ -21,7 +22,7 @@ Module CsvExport
                 ' SubItems includes the item's own text as its first entry, so every row starts
                 ' with the first column.
                 For Each subItem As ListViewItem.ListViewSubItem In item.SubItems
-                    head += String.Format("{0},", subItem.Text)
+                    head += String.Format("{0},", CsvField(subItem.Text))
                 Next
                 line.AppendLine(head.Substring(0, head.Length - 1))
                 head = String.Empty
@@ -37,6 +38,14 @@ Module CsvExport
         Catch ex As Exception
             Return False
         End Try
+    End Function
+
+    ''' <summary>
+    ''' Puts a value that holds a comma, a quote or a line break in quotes, doubling its quotes.
+    ''' </summary>
+    Private Function CsvField(ByVal text As String) As String
+        If text.IndexOfAny({","c, """"c, ControlChars.Cr, ControlChars.Lf}) < 0 Then Return text
+        Return """" & text.Replace("""", """""") & """"
     End Function
 
 End Module

@@ -196,7 +196,8 @@ Module Device
                 obj.Label92.Visible = True
             End If
             If s_img1 IsNot Nothing Then
-                obj.imgClient2.Image = s_img1
+                ' A copy, so that S_ClearFields can dispose s_img1 while the form still shows it.
+                obj.imgClient2.Image = New Bitmap(s_img1)
                 obj.imgClient.Visible = False
                 obj.imgClient2.Visible = True
             Else
@@ -262,7 +263,9 @@ Module Device
                         DL_EXTRACT_ID(obj)
                     Else
                         obj.Label92.Visible = False
-                        obj.PictureBox2.Image = GetImage(m_ScanPath) 'back
+                        ' Kept in s_img2, so that the next S_ClearFields releases the scan file.
+                        s_img2 = GetImage(m_ScanPath)
+                        obj.PictureBox2.Image = s_img2 'back
                         Application.DoEvents()
                         obj.Label8.Text = ""
                         obj.Label8.Visible = False
@@ -408,8 +411,9 @@ Module Device
             ' -13 is tolerated here as it is in InitSDK.
             If lngRet < 0 And lngRet <> -13 Then
                 BizError(lngRet)
-                obj.Label8.Text = "Scanner Error"
+                ' Set after the reset, which clears Label8, so that the caller sees the error.
                 ResetScanner()
+                obj.Label8.Text = "Scanner Error"
                 obj.Label8.Visible = True
             Else
                 lngRet = CBizScan.GetBizData(16, 0, strBarcode, strMerged)

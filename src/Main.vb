@@ -164,9 +164,6 @@ Public Class Main
                 RedBox.Visible = True
         End Select
         Label12.Text = "(" & (i + 1).ToString & " of " & profileCount.ToString & ")"
-        ' The history and the visit belong to the member shown.
-        RichTextBox2.Text = ""
-        visitid = ""
         PopulateCheckinInfo(txtID.Text.Trim, Me)
         DetermineCheckinoutStatus(Me)
         DetermineExpDate(Me, 2)

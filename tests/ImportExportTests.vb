@@ -33,11 +33,13 @@ Public Class ImportExportTests
 
     <Fact>
     Public Sub ReadCSVFileSplitsRowsOutsideQuotes()
-        ReadCsv("ID,LAST,FIRST", "A1,O'Neil,""Ann, Jr""", "A2,Kim,Bo")
+        ReadCsv("ID,LAST,FIRST", "A1,O'Neil,""Ann, Jr""", "", "A2,Kim,Bo")
         Assert.Equal(2L, Common.num_rows)
         Assert.Equal(2L, Common.num_cols)
         Assert.Equal("O Neil", Common.strfilearray(1, 1))
         Assert.Equal("Ann, Jr", Common.strfilearray(1, 2))
+        ' A blank line between rows is closed up.
+        Assert.Equal("Bo", Common.strfilearray(2, 2))
         Dim columns As New ListBox
         Common.PopulateCSVColumns(columns)
         Assert.Equal({"1 - ID", "2 - LAST", "3 - FIRST"}, columns.Items.Cast(Of String).ToArray())
@@ -68,6 +70,13 @@ Public Class ImportExportTests
             Assert.Equal("Update " & table & " Set NOTES = '', EMAIL = '', CLASS = '', ZIP = '', STATE = '', CITY = '', ADDRESS1 = '', ADDRESS2 = '', HOME_PHONE = '', MEMBER_AUTH = 'Active', PHOTO_1 =(@photo1) Where AUX_ID ='A1'|p1.jpg", Common.sqluparray(0))
             Assert.Equal("Update " & table & " Set NOTES = '', EMAIL = '', CLASS = '', ZIP = '', STATE = '', CITY = '', ADDRESS1 = '', ADDRESS2 = '', HOME_PHONE = '', MEMBER_AUTH = 'Restricted' Where AUX_ID ='A2'", Common.sqluparray(1))
         Next
+        ' An empty expiry is a year from today when no enroll date comes before it, and an empty
+        ' birth date is NULL.
+        ReadCsv("ID,LAST,EXP,DOB", "A4,Lee,,")
+        Assert.True(Common.LoadData("1-1,2-2,3-3,4-4", List("1 - AUX_ID", "2 - LNAME", "3 - EXP_DATE", "4 - DOB"), file))
+        Dim insert As String = Common.sqlinsarray(0).Split("|"c)(0)
+        Assert.Equal("Insert Into " & table & " (AUX_ID,LNAME,EXP_DATE,DOB) Values('A4','Lee','" & CStr(Date.Today.AddYears(1)) & "',NULL)", insert)
+        Exec(insert)
         ' A row without a name, and an empty link map, load nothing.
         ReadCsv("ID,LAST,FIRST,AUTH,PHOTO", "A3,,Cy,,")
         Assert.False(Common.LoadData("1-1,2-2,3-3,4-4,5-5", fields, file))
@@ -105,7 +114,7 @@ Public Class ImportExportTests
     <InlineData("1-1,2-9", "The right hand part of the entries in the link map must be between 1 and 3.")>
     <InlineData("1-1,2-2,2-3", "The same field cannot be mapped multiple times in the link map.")>
     <InlineData("1-1,2-2,2-2", "Link map contains duplicate entry.")>
-    <InlineData("1-2,11-1", "The Aux ID field should be mapped to the first field(ID) of the CSV columns listbox.")>
+    <InlineData("1-2,11-1", "It is required to map the Aux ID field to the first field(ID) of the CSV columns listbox.")>
     <InlineData("1-1,x-2", "An error occured while validating the link map.Invalid link map.")>
     Public Sub ValidateLinksNamesWhatIsWrongWithTheMap(ByVal map As String, ByVal message As String)
         Dim fields As ListBox = List("1 - AUX_ID", "2 - LNAME", "3 - FNAME")
@@ -147,10 +156,10 @@ Public Class ImportExportTests
             photo.Save(jpeg, ImageFormat.Jpeg)
         End Using
         Exec("INSERT INTO TBL_MEMBERS (AUX_ID,LNAME,PHOTO_1) VALUES ('a1','Lee',@p0)", jpeg.ToArray())
-        Exec("INSERT INTO TBL_MEMBERS (AUX_ID,LNAME) VALUES ('B2','Kim')")
+        Exec("INSERT INTO TBL_MEMBERS (AUX_ID,LNAME) VALUES ('B""2','Kim')")
         Dim fields As ListBox = List("01 - MEMBER_ID", "02 - AUX_ID", "03 - PHOTO_1")
         Assert.Equal(2, Common.ExportData(fields, New TextBox With {.Text = "out.csv"}))
-        Assert.Equal({"""MEMBER_ID"",""AUX_ID"",""PHOTO_1""", """1"",""A1"",""1.jpg""", """2"",""B2"","""""},
+        Assert.Equal({"""MEMBER_ID"",""AUX_ID"",""PHOTO_1""", """1"",""A1"",""1.jpg""", """2"",""B""""2"","""""},
                      File.ReadAllLines(Path.Combine(dir, "out.csv")))
         Using saved As Image = Image.FromFile(Path.Combine(dir, "1.jpg"))
             Assert.Equal(12, saved.Width)
@@ -165,9 +174,10 @@ Public Class ImportExportTests
         lv.Columns.Add("City")
         lv.Items.Add(New ListViewItem({"Ann", "Paris"}))
         lv.Items.Add(New ListViewItem({"Bo", "Rome"}))
+        lv.Items.Add(New ListViewItem({"Lee, Cy", "Old ""Town"""}))
         Dim file As String = Path.Combine(dir, "list.csv")
         Assert.True(CsvExport.ExportToCsv(file, lv))
-        Assert.Equal({"Name,City", "Ann,Paris", "Bo,Rome", ""}, IO.File.ReadAllLines(file))
+        Assert.Equal({"Name,City", "Ann,Paris", "Bo,Rome", """Lee, Cy"",""Old """"Town""""""", ""}, IO.File.ReadAllLines(file))
         Assert.False(CsvExport.ExportToCsv(Path.Combine(dir, "empty.csv"), New ListView))
     End Sub
 

@@ -86,6 +86,7 @@ Public Class MemberTests
         Assert.Equal("(1 of 2)", f.Label12.Text)
         Assert.Equal(first.ToString, f.txtID.Text)
         Assert.Equal("", f.RichTextBox2.Text)
+        Assert.Equal("", Common.visitid)
     End Sub
 
     <Fact>
@@ -237,6 +238,22 @@ Public Class MemberTests
         Assert.False(f.RedBox.Visible)
     End Sub
 
+    <Fact>
+    Public Sub ACutOffClosesAVisitBegunAfterItOnTheNextDayInADayFirstCulture()
+        Exec("UPDATE TBL_CHECK_OUT SET B_OPTION=2,CHKTIME2='18:00' WHERE WNAME='Admin'")
+        Dim id As Integer = AddMember("A1", "Lee", "Ann", New Date(1980, 1, 2), "Active", Date.Today.AddYears(1))
+        Exec("INSERT INTO TBL_VISIT_HISTORY (MEMBER_ID,VISIT_IN,VISIT_NOTE) VALUES (@p0,@p1,'')", id, New Date(2026, 1, 20, 20, 0, 0))
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+        Try
+            Find(id)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Assert.Equal(New Date(2026, 1, 21, 18, 0, 0), Query("SELECT VISIT_OUT FROM TBL_VISIT_HISTORY").Rows(0)(0))
+        Assert.True(f.Button9.Visible)
+    End Sub
+
     ''' <summary>
     ''' An open visit that began hoursAgo, under each check-out rule: closed at the deadline
     ''' (closedAfter minutes after check-in), or left open with the check-out button shown.
@@ -261,7 +278,9 @@ Public Class MemberTests
             Assert.Equal(2, f.RichTextBox2.Text.Split("["c).Length - 1)
             Assert.True(f.Button9.Visible)
         ElseIf closedAfter = -2 Then
-            Assert.Equal(CDate(Day(visitIn) & " " & cutoff), visitOut)
+            ' The first cut-off after the check-in.
+            Dim first As Date = visitIn.Date + TimeSpan.Parse(cutoff)
+            Assert.Equal(If(first < visitIn, first.AddDays(1), first), visitOut)
         Else
             Assert.True(IsDBNull(visitOut))
             Assert.True(f.Button56.Visible)

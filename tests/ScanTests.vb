@@ -55,6 +55,14 @@ Public Class ScanTests
         Assert.True(f.imgClient2.Visible)
         Assert.Equal(86, f.PictureBox2.Image.Width)
         Assert.False(File.Exists(Path.Combine(cardDir, "card.txt")))
+        ' Scanning the back keeps the face shown, and the next scan releases the back's image.
+        LayOutLicence()
+        Device.DL_BZ_SCAN_ID(f, 1)
+        Assert.Equal(30, f.imgClient2.Image.Width)
+        Dim back As Image = f.PictureBox2.Image
+        LayOutLicence()
+        Device.DL_BZ_SCAN_ID(f, 1)
+        Assert.Throws(Of ArgumentException)(Function() back.Width)
     End Sub
 
     <Fact>
@@ -79,6 +87,11 @@ Public Class ScanTests
         Assert.Equal("Elm Street", f.TextBox8.Text)
         Assert.Equal("DE", f.TextBox11.Text)
         Assert.Equal("", f.txtDob.Text.Replace("/", "").Trim)
+        ' A card that cannot be read shows the error and fills nothing.
+        LayOutCard()
+        Device.DL_BZ_SCAN_ID(f)
+        Assert.Equal("Scanner Error", f.Label8.Text)
+        Assert.Equal("", f.txtFname.Text)
     End Sub
 
     <Fact>
