@@ -36,7 +36,7 @@ Partial Module Common
                         kpath = ""
                     End If
                     If kpath.Trim.Length > 0 Then
-                        Dim conn As New OleDbConnection
+                        Using conn As New OleDbConnection
                         ' The path is wrapped in double quotes so that a file path containing
                         ' spaces or semicolons stays one Data Source value.
                         conn.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" & kpath & """;Persist Security Info=False;"
@@ -56,6 +56,7 @@ Partial Module Common
                             End If
                             conn.Close()
                         End If
+                        End Using
                     End If
                 ElseIf ktype.Trim = "S" Then
                     Dim kpath As String
@@ -103,7 +104,7 @@ Partial Module Common
                             conString = "Data Source=" & kpath & ";Initial Catalog=" & sServer & ";User ID=" & sUid & ";Password=" & sPwd & ";Connection Timeout=10"
                         End If
                         If conString.Trim.Length > 0 Then
-                            Dim conn As New SqlClient.SqlConnection(conString)
+                            Using conn As New SqlClient.SqlConnection(conString)
                             conn.Open()
                             If conn.State = ConnectionState.Open Then
                                 Dim strSql As String
@@ -117,6 +118,7 @@ Partial Module Common
                                 End If
                                 conn.Close()
                             End If
+                            End Using
                         End If
                     End If
                 End If

@@ -89,7 +89,7 @@ Partial Module Common
                             str_sqlcon = "Data Source=" & db_server & ";Initial Catalog=" & db_catalog & ";User ID=" & db_user & ";Password=" & db_pass
                         End If
                         If str_sqlcon.Trim.Length > 0 Then
-                            Dim dbcon = New SqlConnection(str_sqlcon)
+                            Using dbcon = New SqlConnection(str_sqlcon)
                             dbcon.Open()
                             If dbcon.State = ConnectionState.Open Then
                                 Dim dbcmd_aux As SqlCommand
@@ -121,6 +121,7 @@ Partial Module Common
                                     End If
                                 Next
                             End If
+                            End Using
                         End If
                     End If
                 End If

@@ -30,7 +30,7 @@ Partial Module Common
                         x = ""
                     End If
                     If x.Trim.Length > 0 Then
-                        Dim cnAC As New OleDbConnection
+                        Using cnAC As New OleDbConnection
                         ' The path is quoted in the connection string so that a path containing a
                         ' semicolon stays one value.
                         cnAC.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" & x & """;Persist Security Info=False;"
@@ -284,6 +284,7 @@ Partial Module Common
                             End Try
                             cnAC.Close()
                         End If
+                        End Using
                     End If
                 ElseIf x.Trim = "S" Then
                     ' For SQL Server, the decoded dpkey is the Data Source and the decoded dsvr is
@@ -329,6 +330,7 @@ Partial Module Common
                         ' test always passes.
                         If cnstr.Trim.Length > 0 Then
                             cn = New SqlClient.SqlConnection(cnstr)
+                            Using cn
                             cn.Open()
                             If cn.State = ConnectionState.Open Then
                                 Dim photosql = ""
@@ -531,6 +533,7 @@ Partial Module Common
                                 End Try
                                 cn.Close()
                             End If
+                            End Using
                         End If
                     End If
                 End If

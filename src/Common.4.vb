@@ -124,7 +124,9 @@ Partial Module Common
                             ' Example: member 1042 gives 1042.jpg for photo_1 and 1042_id.jpg for
                             ' photo_2.
                             picdata = access_read("MEMBER_ID").ToString.Trim & ".jpg"
-                            Image.FromStream(New MemoryStream(photoBytes)).Save(photodir & picdata, ImageFormat.Jpeg)
+                            Using img As Image = Image.FromStream(New MemoryStream(photoBytes))
+                              img.Save(photodir & picdata, ImageFormat.Jpeg)
+                            End Using
                           End If
                         End If
 
@@ -133,7 +135,9 @@ Partial Module Common
                           photoBytes2 = access_read(flds(X))
                           If photoBytes2.Length > 0 Then
                             picdata = access_read("MEMBER_ID").ToString.Trim & "_id.jpg"
-                            Image.FromStream(New MemoryStream(photoBytes2)).Save(photodir & picdata, ImageFormat.Jpeg)
+                            Using img As Image = Image.FromStream(New MemoryStream(photoBytes2))
+                              img.Save(photodir & picdata, ImageFormat.Jpeg)
+                            End Using
                           End If
                         End If
 
@@ -254,7 +258,9 @@ Partial Module Common
                               photoBytes = sql_read(flds(X))
                               If photoBytes.Length > 0 Then
                                 picdata = sql_read("MEMBER_ID").ToString.Trim & ".jpg"
-                                Image.FromStream(New MemoryStream(photoBytes)).Save(photodir & picdata, ImageFormat.Jpeg)
+                                Using img As Image = Image.FromStream(New MemoryStream(photoBytes))
+                                  img.Save(photodir & picdata, ImageFormat.Jpeg)
+                                End Using
                               End If
                             End If
 
@@ -263,7 +269,9 @@ Partial Module Common
                               photoBytes2 = sql_read(flds(X))
                               If photoBytes2.Length > 0 Then
                                 picdata = sql_read("MEMBER_ID").ToString.Trim & "_id.jpg"
-                                Image.FromStream(New MemoryStream(photoBytes2)).Save(photodir & picdata, ImageFormat.Jpeg)
+                                Using img As Image = Image.FromStream(New MemoryStream(photoBytes2))
+                                  img.Save(photodir & picdata, ImageFormat.Jpeg)
+                                End Using
                               End If
                             End If
 
@@ -299,7 +307,9 @@ Partial Module Common
       '
     Catch ex As Exception
       ' Any failure returns 0, the same result as a table with no rows, and a partly written file
-      ' or photos may remain.
+      ' or photos may remain. The connection is closed, and its reader with it.
+      If access_con IsNot Nothing Then access_con.Close()
+      If con_sql IsNot Nothing Then con_sql.Close()
       Return 0
     End Try
   End Function

@@ -27,7 +27,7 @@ Partial Module Common
                     End If
 
                     If db_path.Trim.Length > 0 Then
-                        Dim db_con As OleDbConnection = New OleDbConnection()
+                        Using db_con As OleDbConnection = New OleDbConnection()
                         ' The path is wrapped in double quotes so spaces or semicolons in it stay
                         ' part of the Data Source value.
                         db_con.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & Chr(34) & db_path & Chr(34) & ";Persist Security Info=False;"
@@ -85,6 +85,7 @@ Partial Module Common
                             End If
                             db_con.Close()
                         End If
+                        End Using
                     End If
                 ElseIf ser_chk.Trim = "S" Then
                     ' In this branch dpkey supplies the SQL Server Data Source. dsvr supplies the
@@ -121,7 +122,7 @@ Partial Module Common
                         End If
 
                         If connetionString.Trim.Length > 0 Then
-                            Dim db_con As SqlConnection = New SqlConnection(connetionString)
+                            Using db_con As SqlConnection = New SqlConnection(connetionString)
                             db_con.Open()
                             If db_con.State = ConnectionState.Open Then
                                 Dim strSQL_Save As String = ""
@@ -171,6 +172,7 @@ Partial Module Common
                                 End If
                                 db_con.Close()
                             End If
+                            End Using
                         End If
                     End If
                 End If

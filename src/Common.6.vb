@@ -28,7 +28,7 @@ Partial Module Common
                     ' With no data file path configured, nothing is read and the form keeps its
                     ' current settings.
                     If tdatabase.Trim.Length > 0 Then
-                        Dim conn As New OleDbConnection
+                        Using conn As New OleDbConnection
                         ' The path is wrapped in double quotes so that spaces or semicolons in it
                         ' do not split the connection string.
                         conn.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" + tdatabase + """;Persist Security Info=False;"
@@ -102,6 +102,7 @@ Partial Module Common
                             data.Close()
                             conn.Close()
                         End If
+                        End Using
                     End If
                 ElseIf tdatabase.Trim() = "S" Then
                     'MS SQL
@@ -153,6 +154,7 @@ Partial Module Common
 
                         If c_string.Trim.Length > 0 Then
                             conn = New SqlConnection(c_string)
+                            Using conn
                             conn.Open()
                             If conn.State = ConnectionState.Open Then
                                 Dim wuname As String = "Admin"
@@ -201,6 +203,7 @@ Partial Module Common
                                 data.Close()
                                 conn.Close()
                             End If
+                            End Using
                         End If
                     End If
                 End If
@@ -230,7 +233,7 @@ Partial Module Common
                     End If
 
                     If tdatabase.Trim.Length > 0 Then
-                        Dim conn As New OleDbConnection
+                        Using conn As New OleDbConnection
                         conn.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" + tdatabase + """;Persist Security Info=False;"
                         conn.Open()
                         If conn.State = ConnectionState.Open Then
@@ -257,6 +260,7 @@ Partial Module Common
                             data.Close()
                             conn.Close()
                         End If
+                        End Using
                     End If
                 ElseIf tdatabase.Trim() = "S" Then
                     'MS SQL
@@ -298,6 +302,7 @@ Partial Module Common
 
                         If c_string.Trim.Length > 0 Then
                             conn = New SqlConnection(c_string)
+                            Using conn
                             conn.Open()
                             If conn.State = ConnectionState.Open Then
                                 Dim wuname As String = "Admin"
@@ -320,6 +325,7 @@ Partial Module Common
                                 data.Close()
                                 conn.Close()
                             End If
+                            End Using
                         End If
                     End If
                 End If
@@ -349,7 +355,7 @@ Partial Module Common
                         tdatabase = ""
                     End If
                     If tdatabase.Trim.Length > 0 Then
-                        Dim conn As New OleDbConnection
+                        Using conn As New OleDbConnection
                         conn.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" + tdatabase + """;Persist Security Info=False;"
                         conn.Open()
                         If conn.State = ConnectionState.Open Then
@@ -379,6 +385,7 @@ Partial Module Common
                             data.Close()
                             conn.Close()
                         End If
+                        End Using
                     End If
                 ElseIf tdatabase.Trim() = "S" Then
                     'MS SQL
@@ -420,6 +427,7 @@ Partial Module Common
 
                         If c_string.Trim.Length > 0 Then
                             conn = New SqlConnection(c_string)
+                            Using conn
                             conn.Open()
                             If conn.State = ConnectionState.Open Then
                                 Dim wuname As String = "Admin"
@@ -445,6 +453,7 @@ Partial Module Common
                                 data.Close()
                                 conn.Close()
                             End If
+                            End Using
                         End If
                     End If
                 End If
@@ -472,7 +481,7 @@ Partial Module Common
                         tdatabase = ""
                     End If
                     If tdatabase.Trim.Length > 0 Then
-                        Dim conn As New OleDbConnection
+                        Using conn As New OleDbConnection
                         conn.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" + tdatabase + """;Persist Security Info=False;"
                         conn.Open()
                         If conn.State = ConnectionState.Open Then
@@ -497,6 +506,7 @@ Partial Module Common
                             data.Close()
                             conn.Close()
                         End If
+                        End Using
                     End If
                 ElseIf tdatabase.Trim() = "S" Then
                     'MS SQL
@@ -538,6 +548,7 @@ Partial Module Common
 
                         If c_string.Trim.Length > 0 Then
                             conn = New SqlConnection(c_string)
+                            Using conn
                             conn.Open()
                             If conn.State = ConnectionState.Open Then
                                 Dim wuname As String = "Admin"
@@ -561,6 +572,7 @@ Partial Module Common
                                 data.Close()
                                 conn.Close()
                             End If
+                            End Using
                         End If
                     End If
                 End If
@@ -588,7 +600,7 @@ Partial Module Common
                         tdatabase = ""
                     End If
                     If tdatabase.Trim.Length > 0 Then
-                        Dim conn As New OleDbConnection
+                        Using conn As New OleDbConnection
                         conn.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" + tdatabase + """;Persist Security Info=False;"
                         conn.Open()
                         If conn.State = ConnectionState.Open Then
@@ -613,6 +625,7 @@ Partial Module Common
                             data.Close()
                             conn.Close()
                         End If
+                        End Using
                     End If
                 ElseIf tdatabase.Trim() = "S" Then
                     'MS SQL
@@ -654,6 +667,7 @@ Partial Module Common
 
                         If c_string.Trim.Length > 0 Then
                             conn = New SqlConnection(c_string)
+                            Using conn
                             conn.Open()
                             If conn.State = ConnectionState.Open Then
                                 Dim wuname As String = "Admin"
@@ -677,6 +691,7 @@ Partial Module Common
                                 data.Close()
                                 conn.Close()
                             End If
+                            End Using
                         End If
                     End If
                 End If

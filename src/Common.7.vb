@@ -28,7 +28,7 @@ Partial Module Common
                         wtk116 = ""
                     End If
                     If wtk116.Trim.Length > 0 Then
-                        Dim conn_ As New System.Data.OleDb.OleDbConnection
+                        Using conn_ As New System.Data.OleDb.OleDbConnection
                         ' The decoded dpkey is the database file path. It is wrapped in double
                         ' quotes so spaces or semicolons in the path stay inside the Data Source
                         ' value.
@@ -65,6 +65,7 @@ Partial Module Common
                             reader.Close()
                             conn_.Close()
                         End If
+                        End Using
                     End If
                 ElseIf wtk116.Trim = "S" Then
                     ' In this branch the decoded dpkey is the server given as Data Source, not a
@@ -110,6 +111,7 @@ Partial Module Common
                         End If
                         If strCon.Trim.Length > 0 Then
                             cn = New SqlClient.SqlConnection(strCon)
+                            Using cn
                             cn.Open()
                             If cn.State = ConnectionState.Open Then
                                 Dim wh As String = "Admin"
@@ -142,6 +144,7 @@ Partial Module Common
                                 reader.Close()
                                 cn.Close()
                             End If
+                            End Using
                         End If
                     End If
                 End If
@@ -173,7 +176,7 @@ Partial Module Common
                         wtk116 = ""
                     End If
                     If wtk116.Trim.Length > 0 Then
-                        Dim conn_ As New System.Data.OleDb.OleDbConnection
+                        Using conn_ As New System.Data.OleDb.OleDbConnection
                         conn_.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" & wtk116 & """;Persist Security Info=False;"
                         conn_.Open()
                         If conn_.State = ConnectionState.Open Then
@@ -196,6 +199,7 @@ Partial Module Common
                             reader.Close()
                             conn_.Close()
                         End If
+                        End Using
                     End If
                 ElseIf wtk116.Trim = "S" Then
                     wtk116 = Transform(My.Settings.dpkey, "123")
@@ -234,6 +238,7 @@ Partial Module Common
                         End If
                         If strCon.Trim.Length > 0 Then
                             cn = New SqlClient.SqlConnection(strCon)
+                            Using cn
                             cn.Open()
                             If cn.State = ConnectionState.Open Then
                                 Dim wh As String = "Admin"
@@ -255,6 +260,7 @@ Partial Module Common
                                 reader.Close()
                                 cn.Close()
                             End If
+                            End Using
                         End If
                     End If
                 End If
@@ -280,7 +286,7 @@ Partial Module Common
                         wtk116 = ""
                     End If
                     If wtk116.Trim.Length > 0 Then
-                        Dim conn_ As New System.Data.OleDb.OleDbConnection
+                        Using conn_ As New System.Data.OleDb.OleDbConnection
                         conn_.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" & wtk116 & """;Persist Security Info=False;"
                         conn_.Open()
                         If conn_.State = ConnectionState.Open Then
@@ -303,6 +309,7 @@ Partial Module Common
                             reader.Close()
                             conn_.Close()
                         End If
+                        End Using
                     End If
                 ElseIf wtk116.Trim = "S" Then
                     wtk116 = Transform(My.Settings.dpkey, "123")
@@ -341,6 +348,7 @@ Partial Module Common
                         End If
                         If strCon.Trim.Length > 0 Then
                             cn = New SqlClient.SqlConnection(strCon)
+                            Using cn
                             cn.Open()
                             If cn.State = ConnectionState.Open Then
                                 Dim wh As String = "Admin"
@@ -362,6 +370,7 @@ Partial Module Common
                                 reader.Close()
                                 cn.Close()
                             End If
+                            End Using
                         End If
                     End If
                 End If
@@ -387,7 +396,7 @@ Partial Module Common
                         wtk116 = ""
                     End If
                     If wtk116.Trim.Length > 0 Then
-                        Dim conn_ As New System.Data.OleDb.OleDbConnection
+                        Using conn_ As New System.Data.OleDb.OleDbConnection
                         conn_.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" & wtk116 & """;Persist Security Info=False;"
                         conn_.Open()
                         If conn_.State = ConnectionState.Open Then
@@ -416,6 +425,7 @@ Partial Module Common
                             reader.Close()
                             conn_.Close()
                         End If
+                        End Using
                     End If
                 ElseIf wtk116.Trim = "S" Then
                     wtk116 = Transform(My.Settings.dpkey, "123")
@@ -454,6 +464,7 @@ Partial Module Common
                         End If
                         If strCon.Trim.Length > 0 Then
                             cn = New SqlClient.SqlConnection(strCon)
+                            Using cn
                             cn.Open()
                             If cn.State = ConnectionState.Open Then
                                 Dim wh As String = "Admin"
@@ -476,6 +487,7 @@ Partial Module Common
                                 reader.Close()
                                 cn.Close()
                             End If
+                            End Using
                         End If
                     End If
                 End If
@@ -500,7 +512,7 @@ Partial Module Common
                         wtk116 = ""
                     End If
                     If wtk116.Trim.Length > 0 Then
-                        Dim conn_ As New System.Data.OleDb.OleDbConnection
+                        Using conn_ As New System.Data.OleDb.OleDbConnection
                         conn_.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" & wtk116 & """;Persist Security Info=False;"
                         conn_.Open()
                         If conn_.State = ConnectionState.Open Then
@@ -520,6 +532,7 @@ Partial Module Common
                             reader.Close()
                             conn_.Close()
                         End If
+                        End Using
                     End If
                 ElseIf wtk116.Trim = "S" Then
                     wtk116 = Transform(My.Settings.dpkey, "123")
@@ -558,6 +571,7 @@ Partial Module Common
                         End If
                         If strCon.Trim.Length > 0 Then
                             cn = New SqlClient.SqlConnection(strCon)
+                            Using cn
                             cn.Open()
                             If cn.State = ConnectionState.Open Then
                                 Dim wh As String = "Admin"
@@ -575,6 +589,7 @@ Partial Module Common
                                 reader.Close()
                                 cn.Close()
                             End If
+                            End Using
                         End If
                     End If
                 End If

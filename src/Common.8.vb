@@ -41,6 +41,7 @@ Partial Module Common
                         ' The data source path is wrapped in quotes so a file path containing
                         ' spaces or semicolons stays a single value.
                         MyConnection2 = New System.Data.OleDb.OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" & myDB & """;Persist Security Info=False;")
+                        Using MyConnection2
                         MyConnection2.Open()
                         Dim oUser As String
 
@@ -109,6 +110,7 @@ Partial Module Common
                             MyReader2.Close()
                             MyConnection2.Close()
                         End If
+                        End Using
                     End If
 
                 ElseIf (myDB.Trim() = "S") Then
@@ -170,6 +172,7 @@ Partial Module Common
                             Dim oUser As String
 
                             MyConnection3 = New SqlConnection(mystring)
+                            Using MyConnection3
                             MyConnection3.Open()
 
                             If (MyConnection3.State = ConnectionState.Open) Then
@@ -227,6 +230,7 @@ Partial Module Common
                                 MyReader3.Close()
                                 MyConnection3.Close()
                             End If
+                            End Using
                         End If
                     End If
                 End If
@@ -277,6 +281,7 @@ Partial Module Common
                     If (myDB.Trim().Length > 0) Then
                         Dim MyConnection2 As System.Data.OleDb.OleDbConnection
                         MyConnection2 = New System.Data.OleDb.OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" & myDB & """;Persist Security Info=False;")
+                        Using MyConnection2
                         MyConnection2.Open()
 
                         If (MyConnection2.State = ConnectionState.Open) Then
@@ -374,6 +379,7 @@ Partial Module Common
                             MyReader2.Close()
                             MyConnection2.Close()
                         End If
+                        End Using
                     End If
 
                 ElseIf (myDB.Trim() = "S") Then
@@ -427,6 +433,7 @@ Partial Module Common
 
                             Dim MyConnection4 As SqlConnection
                             MyConnection4 = New SqlConnection(mystring)
+                            Using MyConnection4
                             MyConnection4.Open()
 
                             If (MyConnection4.State = ConnectionState.Open) Then
@@ -500,6 +507,7 @@ Partial Module Common
                                 MyReader3.Close()
                                 MyConnection4.Close()
                             End If
+                            End Using
                         End If
                     End If
                 End If
@@ -540,6 +548,7 @@ Partial Module Common
                             If (myDB.Trim().Length > 0) Then
                                 Dim MyConnection2 As System.Data.OleDb.OleDbConnection
                                 MyConnection2 = New System.Data.OleDb.OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" & myDB & """;Persist Security Info=False;")
+                                Using MyConnection2
                                 MyConnection2.Open()
                                 Dim oUser As String
 
@@ -596,6 +605,7 @@ Partial Module Common
                                     MyConnection2.Close()
 
                                 End If
+                                End Using
 
                             End If
                         ElseIf (myDB.Trim() = "S") Then
@@ -652,6 +662,7 @@ Partial Module Common
 
                                     Dim MyConnection4 As SqlConnection
                                     MyConnection4 = New SqlConnection(mystring)
+                                    Using MyConnection4
                                     MyConnection4.Open()
 
                                     If (MyConnection4.State = ConnectionState.Open) Then
@@ -694,6 +705,7 @@ Partial Module Common
 
 
                                     End If
+                                    End Using
                                 End If
                             End If
                         End If

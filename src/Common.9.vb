@@ -26,6 +26,7 @@ Partial Module Common
                         Dim conn As OleDb.OleDbConnection
                         Dim constr As String
                         conn = New System.Data.OleDb.OleDbConnection
+                        Using conn
                         ' dbpath is quoted inside Data Source so that a path containing spaces or
                         ' semicolons stays a single value.
                         constr = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" & dbpath & """;Persist Security Info=False;"
@@ -95,6 +96,7 @@ Partial Module Common
                                                         Dim newconn As OleDb.OleDbConnection
                                                         Dim newconstr As String
                                                         newconn = New System.Data.OleDb.OleDbConnection
+                                                        Using newconn
                                                         newconstr = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" & dbpath & """;Persist Security Info=False;"
                                                         newconn.ConnectionString = newconstr
                                                         newconn.Open()
@@ -110,6 +112,7 @@ Partial Module Common
                                                             Cmd.ExecuteNonQuery()
                                                             newconn.Close()
                                                         End If
+                                                        End Using
                                                         ' This runs even when newconn did not report Open,
                                                         ' in which case no row was written.
                                                         PopulateCheckinInfo(obj.txtID.Text.Trim, obj)
@@ -126,6 +129,7 @@ Partial Module Common
                                                         Dim newconn As OleDb.OleDbConnection
                                                         Dim newconstr As String
                                                         newconn = New System.Data.OleDb.OleDbConnection
+                                                        Using newconn
                                                         newconstr = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" & dbpath & """;Persist Security Info=False;"
                                                         newconn.ConnectionString = newconstr
                                                         newconn.Open()
@@ -137,6 +141,7 @@ Partial Module Common
                                                             Cmd.ExecuteNonQuery()
                                                             newconn.Close()
                                                         End If
+                                                        End Using
                                                         PopulateCheckinInfo(obj.txtID.Text.Trim, obj)
                                                         obj.Button9.Visible = True
                                                         obj.Button56.Visible = False
@@ -151,6 +156,7 @@ Partial Module Common
                                                         Dim newconn As OleDb.OleDbConnection
                                                         Dim newconstr As String
                                                         newconn = New System.Data.OleDb.OleDbConnection
+                                                        Using newconn
                                                         newconstr = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" & dbpath & """;Persist Security Info=False;"
                                                         newconn.ConnectionString = newconstr
                                                         newconn.Open()
@@ -162,6 +168,7 @@ Partial Module Common
                                                             Cmd.ExecuteNonQuery()
                                                             newconn.Close()
                                                         End If
+                                                        End Using
                                                         PopulateCheckinInfo(obj.txtID.Text.Trim, obj)
                                                         obj.Button9.Visible = True
                                                         obj.Button56.Visible = False
@@ -186,6 +193,7 @@ Partial Module Common
                                                     Dim newconn As OleDb.OleDbConnection
                                                     Dim newconstr As String
                                                     newconn = New System.Data.OleDb.OleDbConnection
+                                                    Using newconn
                                                     newconstr = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" & dbpath & """;Persist Security Info=False;"
                                                     newconn.ConnectionString = newconstr
                                                     newconn.Open()
@@ -197,6 +205,7 @@ Partial Module Common
                                                         Cmd.ExecuteNonQuery()
                                                         newconn.Close()
                                                     End If
+                                                    End Using
                                                     PopulateCheckinInfo(obj.txtID.Text.Trim, obj)
                                                     obj.Button9.Visible = True
                                                     obj.Button56.Visible = False
@@ -218,6 +227,7 @@ Partial Module Common
                                                             Dim newconn As OleDb.OleDbConnection
                                                             Dim newconstr As String
                                                             newconn = New System.Data.OleDb.OleDbConnection
+                                                            Using newconn
                                                             newconstr = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" & dbpath & """;Persist Security Info=False;"
                                                             newconn.ConnectionString = newconstr
                                                             newconn.Open()
@@ -229,6 +239,7 @@ Partial Module Common
                                                                 Cmd.ExecuteNonQuery()
                                                                 newconn.Close()
                                                             End If
+                                                            End Using
                                                             PopulateCheckinInfo(obj.txtID.Text.Trim, obj)
                                                             obj.Button9.Visible = True
                                                             obj.Button56.Visible = False
@@ -264,6 +275,7 @@ Partial Module Common
                             ' This is reached only when no exception occurred on the way.
                             conn.Close()
                         End If
+                        End Using
                     End If
                 ElseIf device.Trim = "S" Then
                     ' In this branch dbpath is used as the SQL Server Data Source. sschecksvr is
@@ -306,6 +318,7 @@ Partial Module Common
                         If chkdet.Trim.Length > 0 Then
                             Dim conn As SqlClient.SqlConnection
                             conn = New SqlClient.SqlConnection(chkdet)
+                            Using conn
                             conn.Open()
                             If conn.State = 1 Then
                                 Dim cin As String = ""
@@ -358,6 +371,7 @@ Partial Module Common
                                                             ' rows are read.
                                                             Dim newconn As SqlClient.SqlConnection
                                                             newconn = New SqlClient.SqlConnection
+                                                            Using newconn
                                                             newconn.ConnectionString = chkdet
                                                             newconn.Open()
                                                             If newconn.State = 1 Then
@@ -368,6 +382,7 @@ Partial Module Common
                                                                 Cmd.ExecuteNonQuery()
                                                                 newconn.Close()
                                                             End If
+                                                            End Using
                                                             ' This runs even when newconn did not report Open,
                                                             ' in which case no row was written.
                                                             PopulateCheckinInfo(obj.txtID.Text.Trim, obj)
@@ -381,6 +396,7 @@ Partial Module Common
                                                         If Convert.ToDateTime(Date.Now.ToString) > Convert.ToDateTime(Convert.ToDateTime(cin).ToString).AddHours(CType(cquan, Integer)) Then
                                                             Dim newconn As SqlClient.SqlConnection
                                                             newconn = New SqlClient.SqlConnection
+                                                            Using newconn
                                                             newconn.ConnectionString = chkdet
                                                             newconn.Open()
                                                             If newconn.State = 1 Then
@@ -391,6 +407,7 @@ Partial Module Common
                                                                 Cmd.ExecuteNonQuery()
                                                                 newconn.Close()
                                                             End If
+                                                            End Using
                                                             PopulateCheckinInfo(obj.txtID.Text.Trim, obj)
                                                             obj.Button9.Visible = True
                                                             obj.Button56.Visible = False
@@ -402,6 +419,7 @@ Partial Module Common
                                                         If Convert.ToDateTime(Date.Now.ToString) > Convert.ToDateTime(Convert.ToDateTime(cin).ToString).AddSeconds(CType(cquan, Integer)) Then
                                                             Dim newconn As SqlClient.SqlConnection
                                                             newconn = New SqlClient.SqlConnection
+                                                            Using newconn
                                                             newconn.ConnectionString = chkdet
                                                             newconn.Open()
                                                             If newconn.State = 1 Then
@@ -412,6 +430,7 @@ Partial Module Common
                                                                 Cmd.ExecuteNonQuery()
                                                                 newconn.Close()
                                                             End If
+                                                            End Using
                                                             PopulateCheckinInfo(obj.txtID.Text.Trim, obj)
                                                             obj.Button9.Visible = True
                                                             obj.Button56.Visible = False
@@ -429,6 +448,7 @@ Partial Module Common
                                                         Dim [cdate] As Date = CutoffOf(cin, ctime)
                                                         Dim newconn As SqlClient.SqlConnection
                                                         newconn = New SqlClient.SqlConnection
+                                                        Using newconn
                                                         newconn.ConnectionString = chkdet
                                                         newconn.Open()
                                                         If newconn.State = 1 Then
@@ -439,6 +459,7 @@ Partial Module Common
                                                             Cmd.ExecuteNonQuery()
                                                             newconn.Close()
                                                         End If
+                                                        End Using
                                                         PopulateCheckinInfo(obj.txtID.Text.Trim, obj)
                                                         obj.Button9.Visible = True
                                                         obj.Button56.Visible = False
@@ -451,6 +472,7 @@ Partial Module Common
                                                                 Dim [cdate] As Date = CutoffOf(cin, ctime)
                                                                 Dim newconn As SqlClient.SqlConnection
                                                                 newconn = New SqlClient.SqlConnection
+                                                                Using newconn
                                                                 newconn.ConnectionString = chkdet
                                                                 newconn.Open()
                                                                 If newconn.State = 1 Then
@@ -461,6 +483,7 @@ Partial Module Common
                                                                     Cmd.ExecuteNonQuery()
                                                                     newconn.Close()
                                                                 End If
+                                                                End Using
                                                                 PopulateCheckinInfo(obj.txtID.Text.Trim, obj)
                                                                 obj.Button9.Visible = True
                                                                 obj.Button56.Visible = False
@@ -496,6 +519,7 @@ Partial Module Common
                                 End If
                                 conn.Close()
                             End If
+                            End Using
                         End If
                     End If
                 End If
