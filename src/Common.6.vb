@@ -97,8 +97,8 @@ Partial Module Common
                                     End If
                                 End While
                             End If
-                            ' The reader and connection are closed only on this path. A throw
-                            ' above skips these lines and goes straight to the Catch.
+                            ' A throw above skips these lines; Using then closes the connection,
+                            ' and the reader with it, on the way to the Catch.
                             data.Close()
                             conn.Close()
                         End If

@@ -272,7 +272,8 @@ Partial Module Common
                                 obj.Button9.Visible = True
                                 obj.Button56.Visible = False
                             End If
-                            ' This is reached only when no exception occurred on the way.
+                            ' This is reached only when no exception occurred on the way; after
+                            ' one, Using closes the connection.
                             conn.Close()
                         End If
                         End Using
