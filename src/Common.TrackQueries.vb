@@ -63,7 +63,7 @@ Partial Module Common
     ''' <summary>
     ''' Returns the TBL_WORKSTATION rows, or Nothing when they cannot be read.
     ''' </summary>
-    Public Function QueryWorkstaion() As DataTable
+    Public Function QueryWorkstation() As DataTable
         Try
             Dim tblpre As String = ""
             Dim dbcon As DbConnection = OpenTrackConnection(tblpre)

@@ -10,7 +10,7 @@ Public Class Login
         TextBox1.Text = ""
         Label8.Visible = False
 
-        Dim dwork As DataTable = Common.QueryWorkstaion()
+        Dim dwork As DataTable = Common.QueryWorkstation()
         If dwork IsNot Nothing Then
             For Each row As DataRow In dwork.Rows
                 ComboBox12.Items.Add(row("WNAME").ToString.Trim)
@@ -49,7 +49,7 @@ Public Class Login
 
     Private Sub Button25_Click(sender As Object, e As EventArgs) Handles Button25.Click
 
-        Dim dwork As DataTable = Common.QueryWorkstaion()
+        Dim dwork As DataTable = Common.QueryWorkstation()
 
         If dwork IsNot Nothing Then
             Dim ok As Integer = 0
