@@ -30,7 +30,7 @@ Partial Module Common
                         Using db_con As OleDbConnection = New OleDbConnection()
                         ' The path is wrapped in double quotes so spaces or semicolons in it stay
                         ' part of the Data Source value.
-                        db_con.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & Chr(34) & db_path & Chr(34) & ";Persist Security Info=False;"
+                        db_con.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & ControlChars.Quote & db_path & ControlChars.Quote & ";Persist Security Info=False;"
                         db_con.Open()
                         If db_con.State = ConnectionState.Open Then
                             Dim strSQL_Save As String = ""

@@ -32,8 +32,7 @@ Partial Module Common
                         constr = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" & dbpath & """;Persist Security Info=False;"
                         conn.ConnectionString = constr
                         conn.Open()
-                        ' State 1 is ConnectionState.Open.
-                        If conn.State = 1 Then
+                        If conn.State = ConnectionState.Open Then
                             Dim cin As String = ""
                             Dim cout As String = ""
                             Dim chkSql As String = "SELECT * FROM TBL_VISIT_HISTORY Where VISIT_ID=?"
@@ -100,7 +99,7 @@ Partial Module Common
                                                         newconstr = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" & dbpath & """;Persist Security Info=False;"
                                                         newconn.ConnectionString = newconstr
                                                         newconn.Open()
-                                                        If newconn.State = 1 Then
+                                                        If newconn.State = ConnectionState.Open Then
                                                             ' VISIT_OUT becomes the deadline (check-in plus the
                                                             ' period), not the current time. In the example
                                                             ' above it is 09:45:00 even if the check runs at
@@ -133,7 +132,7 @@ Partial Module Common
                                                         newconstr = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" & dbpath & """;Persist Security Info=False;"
                                                         newconn.ConnectionString = newconstr
                                                         newconn.Open()
-                                                        If newconn.State = 1 Then
+                                                        If newconn.State = ConnectionState.Open Then
                                                             Dim updsql As String = "Update TBL_VISIT_HISTORY Set VISIT_OUT=? WHERE VISIT_ID=?"
                                                             Dim Cmd = New OleDb.OleDbCommand(updsql, newconn)
                                                             Cmd.Parameters.AddWithValue("@visitout", Convert.ToDateTime(Convert.ToDateTime(cin).ToString).AddHours(CType(cquan, Integer)))
@@ -160,7 +159,7 @@ Partial Module Common
                                                         newconstr = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" & dbpath & """;Persist Security Info=False;"
                                                         newconn.ConnectionString = newconstr
                                                         newconn.Open()
-                                                        If newconn.State = 1 Then
+                                                        If newconn.State = ConnectionState.Open Then
                                                             Dim updsql As String = "Update TBL_VISIT_HISTORY Set VISIT_OUT=? WHERE VISIT_ID=?"
                                                             Dim Cmd = New OleDb.OleDbCommand(updsql, newconn)
                                                             Cmd.Parameters.AddWithValue("@visitout", Convert.ToDateTime(Convert.ToDateTime(cin).ToString).AddSeconds(CType(cquan, Integer)))
@@ -197,7 +196,7 @@ Partial Module Common
                                                     newconstr = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" & dbpath & """;Persist Security Info=False;"
                                                     newconn.ConnectionString = newconstr
                                                     newconn.Open()
-                                                    If newconn.State = 1 Then
+                                                    If newconn.State = ConnectionState.Open Then
                                                         Dim updsql As String = "Update TBL_VISIT_HISTORY Set VISIT_OUT=? WHERE VISIT_ID=?"
                                                         Dim Cmd = New OleDb.OleDbCommand(updsql, newconn)
                                                         Cmd.Parameters.AddWithValue("@visitout", [cdate])
@@ -231,7 +230,7 @@ Partial Module Common
                                                             newconstr = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" & dbpath & """;Persist Security Info=False;"
                                                             newconn.ConnectionString = newconstr
                                                             newconn.Open()
-                                                            If newconn.State = 1 Then
+                                                            If newconn.State = ConnectionState.Open Then
                                                                 Dim updsql As String = "Update TBL_VISIT_HISTORY Set VISIT_OUT=? WHERE VISIT_ID=?"
                                                                 Dim Cmd = New OleDb.OleDbCommand(updsql, newconn)
                                                                 Cmd.Parameters.AddWithValue("@visitout", [cdate])
@@ -321,7 +320,7 @@ Partial Module Common
                             conn = New SqlClient.SqlConnection(chkdet)
                             Using conn
                             conn.Open()
-                            If conn.State = 1 Then
+                            If conn.State = ConnectionState.Open Then
                                 Dim cin As String = ""
                                 Dim cout As String = ""
                                 ' The catalog name is placed inside brackets to form a three-part
@@ -375,7 +374,7 @@ Partial Module Common
                                                             Using newconn
                                                             newconn.ConnectionString = chkdet
                                                             newconn.Open()
-                                                            If newconn.State = 1 Then
+                                                            If newconn.State = ConnectionState.Open Then
                                                                 Dim updsql As String = "Update [" & sschecksvr & "].[dbo].[TBL_VISIT_HISTORY] Set VISIT_OUT=@visitout WHERE VISIT_ID=@visitid"
                                                                 Dim Cmd = New SqlClient.SqlCommand(updsql, newconn)
                                                                 Cmd.Parameters.AddWithValue("@visitout", Convert.ToDateTime(Convert.ToDateTime(cin).ToString).AddMinutes(CType(cquan, Integer)))
@@ -400,7 +399,7 @@ Partial Module Common
                                                             Using newconn
                                                             newconn.ConnectionString = chkdet
                                                             newconn.Open()
-                                                            If newconn.State = 1 Then
+                                                            If newconn.State = ConnectionState.Open Then
                                                                 Dim updsql As String = "Update [" & sschecksvr & "].[dbo].[TBL_VISIT_HISTORY] Set VISIT_OUT=@visitout WHERE VISIT_ID=@visitid"
                                                                 Dim Cmd = New SqlClient.SqlCommand(updsql, newconn)
                                                                 Cmd.Parameters.AddWithValue("@visitout", Convert.ToDateTime(Convert.ToDateTime(cin).ToString).AddHours(CType(cquan, Integer)))
@@ -423,7 +422,7 @@ Partial Module Common
                                                             Using newconn
                                                             newconn.ConnectionString = chkdet
                                                             newconn.Open()
-                                                            If newconn.State = 1 Then
+                                                            If newconn.State = ConnectionState.Open Then
                                                                 Dim updsql As String = "Update [" & sschecksvr & "].[dbo].[TBL_VISIT_HISTORY] Set VISIT_OUT=@visitout WHERE VISIT_ID=@visitid"
                                                                 Dim Cmd = New SqlClient.SqlCommand(updsql, newconn)
                                                                 Cmd.Parameters.AddWithValue("@visitout", Convert.ToDateTime(Convert.ToDateTime(cin).ToString).AddSeconds(CType(cquan, Integer)))
@@ -452,7 +451,7 @@ Partial Module Common
                                                         Using newconn
                                                         newconn.ConnectionString = chkdet
                                                         newconn.Open()
-                                                        If newconn.State = 1 Then
+                                                        If newconn.State = ConnectionState.Open Then
                                                             Dim updsql As String = "Update [" & sschecksvr & "].[dbo].[TBL_VISIT_HISTORY] Set VISIT_OUT=@visitout WHERE VISIT_ID=@visitid"
                                                             Dim Cmd = New SqlClient.SqlCommand(updsql, newconn)
                                                             Cmd.Parameters.AddWithValue("@visitout", [cdate])
@@ -476,7 +475,7 @@ Partial Module Common
                                                                 Using newconn
                                                                 newconn.ConnectionString = chkdet
                                                                 newconn.Open()
-                                                                If newconn.State = 1 Then
+                                                                If newconn.State = ConnectionState.Open Then
                                                                     Dim updsql As String = "Update [" & sschecksvr & "].[dbo].[TBL_VISIT_HISTORY] Set VISIT_OUT=@visitout WHERE VISIT_ID=@visitid"
                                                                     Dim Cmd = New SqlClient.SqlCommand(updsql, newconn)
                                                                     Cmd.Parameters.AddWithValue("@visitout", [cdate])

@@ -94,9 +94,9 @@ Partial Module Common
                     flds = selfields.Split(",")
                     For X = 0 To flds.Count - 1
                       If X = flds.Count - 1 Then
-                        data &= Chr(34) & flds(X) & Chr(34)
+                        data &= ControlChars.Quote & flds(X) & ControlChars.Quote
                       Else
-                        data &= Chr(34) & flds(X) & Chr(34) & ","
+                        data &= ControlChars.Quote & flds(X) & ControlChars.Quote & ","
                       End If
                     Next
                     sw.WriteLine(data)
@@ -142,11 +142,11 @@ Partial Module Common
                         End If
 
                         ' A quote inside the value is doubled, as CSV asks.
-                        picdata = picdata.Replace(Chr(34), Chr(34) & Chr(34))
+                        picdata = picdata.Replace(ControlChars.Quote, ControlChars.Quote & ControlChars.Quote)
                         If X = flds.Count - 1 Then
-                          data &= Chr(34) & picdata & Chr(34)
+                          data &= ControlChars.Quote & picdata & ControlChars.Quote
                         Else
-                          data &= Chr(34) & picdata & Chr(34) & ","
+                          data &= ControlChars.Quote & picdata & ControlChars.Quote & ","
                         End If
 
                       Next
@@ -234,9 +234,9 @@ Partial Module Common
                         flds = selected_fields.Split(",")
                         For X = 0 To flds.Count - 1
                           If X = flds.Count - 1 Then
-                            data &= Chr(34) & flds(X) & Chr(34)
+                            data &= ControlChars.Quote & flds(X) & ControlChars.Quote
                           Else
-                            data &= Chr(34) & flds(X) & Chr(34) & ","
+                            data &= ControlChars.Quote & flds(X) & ControlChars.Quote & ","
                           End If
                         Next
                         sw.WriteLine(data)
@@ -275,11 +275,11 @@ Partial Module Common
                               End If
                             End If
 
-                            picdata = picdata.Replace(Chr(34), Chr(34) & Chr(34))
+                            picdata = picdata.Replace(ControlChars.Quote, ControlChars.Quote & ControlChars.Quote)
                             If X = flds.Count - 1 Then
-                              data &= Chr(34) & picdata & Chr(34)
+                              data &= ControlChars.Quote & picdata & ControlChars.Quote
                             Else
-                              data &= Chr(34) & picdata & Chr(34) & ","
+                              data &= ControlChars.Quote & picdata & ControlChars.Quote & ","
                             End If
 
                           Next

@@ -29,7 +29,7 @@ Partial Module Common
                         Dim dbcon = New OleDbConnection
                         ' The path is wrapped in double quotes so that a path containing spaces or
                         ' semicolons stays a single Data Source value.
-                        dbcon.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & Chr(34) & db_access & Chr(34) & ";Persist Security Info=False;"
+                        dbcon.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & ControlChars.Quote & db_access & ControlChars.Quote & ";Persist Security Info=False;"
                         dbcon.Open()
                         If dbcon.State = ConnectionState.Open Then
                             Dim dbcmd_aux As OleDb.OleDbCommand
@@ -148,7 +148,7 @@ Partial Module Common
                     End If
                     If db_access.Trim.Length > 0 Then
                         Dim dbcon = New OleDbConnection
-                        dbcon.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & Chr(34) & db_access & Chr(34) & ";Persist Security Info=False;"
+                        dbcon.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & ControlChars.Quote & db_access & ControlChars.Quote & ";Persist Security Info=False;"
                         dbcon.Open()
                         If dbcon.State = ConnectionState.Open Then
                             Dim dbcmd_aux As OleDb.OleDbCommand
@@ -291,7 +291,7 @@ Partial Module Common
                 End If
                 If db_access.Trim.Length > 0 Then
                     Dim dbcon = New OleDbConnection
-                    dbcon.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & Chr(34) & db_access & Chr(34) & ";Persist Security Info=False;"
+                    dbcon.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & ControlChars.Quote & db_access & ControlChars.Quote & ";Persist Security Info=False;"
                     dbcon.Open()
                     If dbcon.State = ConnectionState.Open Then
                         Dim dbcmd_mem As OleDb.OleDbCommand
@@ -413,7 +413,7 @@ Partial Module Common
                 End If
                 If db_access.Trim.Length > 0 Then
                     Dim dbcon = New OleDbConnection
-                    dbcon.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & Chr(34) & db_access & Chr(34) & ";Persist Security Info=False;"
+                    dbcon.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & ControlChars.Quote & db_access & ControlChars.Quote & ";Persist Security Info=False;"
                     dbcon.Open()
                     If dbcon.State = ConnectionState.Open Then
                         Dim dbcmd_mem As OleDb.OleDbCommand

@@ -18,7 +18,7 @@ Partial Module Common
             If My.Settings.dpkey.Trim.Length > 0 Then db_access = Transform(My.Settings.dpkey, "123")
             If db_access.Trim.Length = 0 Then Return Nothing
             Dim dbcon = New OleDbConnection
-            dbcon.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & Chr(34) & db_access & Chr(34) & ";Persist Security Info=False;"
+            dbcon.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & ControlChars.Quote & db_access & ControlChars.Quote & ";Persist Security Info=False;"
             dbcon.Open()
             Return dbcon
         ElseIf db_platform.Trim = "S" Then

@@ -87,7 +87,7 @@ Public Class Login
     End Sub
 
     Private Sub TextBox1_KeyPress(sender As Object, e As KeyPressEventArgs) Handles TextBox1.KeyPress
-        If Asc(e.KeyChar) = 13 Then
+        If e.KeyChar = ControlChars.Cr Then
             Button25_Click(Nothing, Nothing)
             e.Handled = True
         Else
