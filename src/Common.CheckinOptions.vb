@@ -17,22 +17,22 @@ Partial Module Common
         Try
             Dim ret As Boolean = False
             If Not String.IsNullOrEmpty(My.Settings.dtkey) Then
-                Dim wtk116 As String = Transform(My.Settings.dtkey, "123")
+                Dim dbsetting As String = Transform(My.Settings.dtkey, "123")
                 ' The decoded dtkey picks the back end: "A" opens an Access file and "S" a SQL
                 ' Server. Any other value, like an empty dtkey, touches no database and returns
                 ' False.
-                If (wtk116.Trim = "A") Then
+                If (dbsetting.Trim = "A") Then
                     If My.Settings.dpkey.Trim.Length > 0 Then
-                        wtk116 = Transform(My.Settings.dpkey, "123")
+                        dbsetting = Transform(My.Settings.dpkey, "123")
                     Else
-                        wtk116 = ""
+                        dbsetting = ""
                     End If
-                    If wtk116.Trim.Length > 0 Then
+                    If dbsetting.Trim.Length > 0 Then
                         Using conn_ As New System.Data.OleDb.OleDbConnection
                         ' The decoded dpkey is the database file path. It is wrapped in double
                         ' quotes so spaces or semicolons in the path stay inside the Data Source
                         ' value.
-                        conn_.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" & wtk116 & """;Persist Security Info=False;"
+                        conn_.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" & dbsetting & """;Persist Security Info=False;"
                         conn_.Open()
                         If conn_.State = ConnectionState.Open Then
                             Dim wh As String = "Admin"
@@ -67,28 +67,28 @@ Partial Module Common
                         End If
                         End Using
                     End If
-                ElseIf wtk116.Trim = "S" Then
+                ElseIf dbsetting.Trim = "S" Then
                     ' In this branch the decoded dpkey is the server given as Data Source, not a
                     ' file path.
-                    wtk116 = Transform(My.Settings.dpkey, "123")
-                    If wtk116.Trim.Length > 0 Then
+                    dbsetting = Transform(My.Settings.dpkey, "123")
+                    If dbsetting.Trim.Length > 0 Then
                         Dim cn As SqlClient.SqlConnection
                         Dim strCon As String
-                        Dim wser As String = ""
+                        Dim catalog As String = ""
                         If My.Settings.dsvr.Trim.Length > 0 Then
-                            wser = Transform(My.Settings.dsvr, "123")
+                            catalog = Transform(My.Settings.dsvr, "123")
                         Else
-                            wser = ""
+                            catalog = ""
                         End If
                         Dim uid As String = ""
-                        Dim pmd As String = ""
+                        Dim pwd As String = ""
 
                         ' Only a decoded daun of exactly "yes" selects Windows authentication. Any
                         ' other value, or a blank daun, falls through to a SQL login built from
                         ' dun and dpwd.
                         If My.Settings.daun.Trim.Length > 0 Then
                             If Transform(My.Settings.daun, "123") = "yes" Then
-                                strCon = "Data Source=" & wtk116 & ";Initial Catalog=" & wser & ";Integrated Security=SSPI"
+                                strCon = "Data Source=" & dbsetting & ";Initial Catalog=" & catalog & ";Integrated Security=SSPI"
                             Else
                                 ' A blank dun or dpwd leaves its value empty in the connection
                                 ' string; the key itself is still written.
@@ -96,18 +96,18 @@ Partial Module Common
                                     uid = Transform(My.Settings.dun, "123")
                                 End If
                                 If My.Settings.dpwd.Trim.Length > 0 Then
-                                    pmd = Transform(My.Settings.dpwd, "123")
+                                    pwd = Transform(My.Settings.dpwd, "123")
                                 End If
-                                strCon = "Data Source=" & wtk116 & ";Initial Catalog=" & wser & ";User ID=" & uid & ";Password=" & pmd
+                                strCon = "Data Source=" & dbsetting & ";Initial Catalog=" & catalog & ";User ID=" & uid & ";Password=" & pwd
                             End If
                         Else
                             If My.Settings.dun.Trim.Length > 0 Then
                                 uid = Transform(My.Settings.dun, "123")
                             End If
                             If My.Settings.dpwd.Trim.Length > 0 Then
-                                pmd = Transform(My.Settings.dpwd, "123")
+                                pwd = Transform(My.Settings.dpwd, "123")
                             End If
-                            strCon = "Data Source=" & wtk116 & ";Initial Catalog=" & wser & ";User ID=" & uid & ";Password=" & pmd
+                            strCon = "Data Source=" & dbsetting & ";Initial Catalog=" & catalog & ";User ID=" & uid & ";Password=" & pwd
                         End If
                         If strCon.Trim.Length > 0 Then
                             cn = New SqlClient.SqlConnection(strCon)
@@ -121,7 +121,7 @@ Partial Module Common
                                 ' it inside the bracketed identifier. A blank dsvr gives [] here,
                                 ' which SQL Server rejects, so the call ends in the Catch and
                                 ' returns False.
-                                Dim sql As String = "SELECT * FROM [" & wser.Replace("]", "]]") & "].[dbo].[TBL_CHECK_OUT] WHERE WNAME=@wname"
+                                Dim sql As String = "SELECT * FROM [" & catalog.Replace("]", "]]") & "].[dbo].[TBL_CHECK_OUT] WHERE WNAME=@wname"
                                 Dim cmd As New SqlClient.SqlCommand(sql, cn)
                                 ' SqlClient binds by name, so @wname here must match the
                                 ' placeholder in the query text. AddWithValue takes its type from
@@ -168,16 +168,16 @@ Partial Module Common
         Try
             Dim ret As Boolean = False
             If Not String.IsNullOrEmpty(My.Settings.dtkey) Then
-                Dim wtk116 As String = Transform(My.Settings.dtkey, "123")
-                If (wtk116.Trim = "A") Then
+                Dim dbsetting As String = Transform(My.Settings.dtkey, "123")
+                If (dbsetting.Trim = "A") Then
                     If My.Settings.dpkey.Trim.Length > 0 Then
-                        wtk116 = Transform(My.Settings.dpkey, "123")
+                        dbsetting = Transform(My.Settings.dpkey, "123")
                     Else
-                        wtk116 = ""
+                        dbsetting = ""
                     End If
-                    If wtk116.Trim.Length > 0 Then
+                    If dbsetting.Trim.Length > 0 Then
                         Using conn_ As New System.Data.OleDb.OleDbConnection
-                        conn_.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" & wtk116 & """;Persist Security Info=False;"
+                        conn_.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" & dbsetting & """;Persist Security Info=False;"
                         conn_.Open()
                         If conn_.State = ConnectionState.Open Then
                             Dim wh As String = "Admin"
@@ -201,40 +201,40 @@ Partial Module Common
                         End If
                         End Using
                     End If
-                ElseIf wtk116.Trim = "S" Then
-                    wtk116 = Transform(My.Settings.dpkey, "123")
-                    If wtk116.Trim.Length > 0 Then
+                ElseIf dbsetting.Trim = "S" Then
+                    dbsetting = Transform(My.Settings.dpkey, "123")
+                    If dbsetting.Trim.Length > 0 Then
                         Dim cn As SqlClient.SqlConnection
                         Dim strCon As String
-                        Dim wser As String = ""
+                        Dim catalog As String = ""
                         If My.Settings.dsvr.Trim.Length > 0 Then
-                            wser = Transform(My.Settings.dsvr, "123")
+                            catalog = Transform(My.Settings.dsvr, "123")
                         Else
-                            wser = ""
+                            catalog = ""
                         End If
                         Dim uid As String = ""
-                        Dim pmd As String = ""
+                        Dim pwd As String = ""
 
                         If My.Settings.daun.Trim.Length > 0 Then
                             If Transform(My.Settings.daun, "123") = "yes" Then
-                                strCon = "Data Source=" & wtk116 & ";Initial Catalog=" & wser & ";Integrated Security=SSPI"
+                                strCon = "Data Source=" & dbsetting & ";Initial Catalog=" & catalog & ";Integrated Security=SSPI"
                             Else
                                 If My.Settings.dun.Trim.Length > 0 Then
                                     uid = Transform(My.Settings.dun, "123")
                                 End If
                                 If My.Settings.dpwd.Trim.Length > 0 Then
-                                    pmd = Transform(My.Settings.dpwd, "123")
+                                    pwd = Transform(My.Settings.dpwd, "123")
                                 End If
-                                strCon = "Data Source=" & wtk116 & ";Initial Catalog=" & wser & ";User ID=" & uid & ";Password=" & pmd
+                                strCon = "Data Source=" & dbsetting & ";Initial Catalog=" & catalog & ";User ID=" & uid & ";Password=" & pwd
                             End If
                         Else
                             If My.Settings.dun.Trim.Length > 0 Then
                                 uid = Transform(My.Settings.dun, "123")
                             End If
                             If My.Settings.dpwd.Trim.Length > 0 Then
-                                pmd = Transform(My.Settings.dpwd, "123")
+                                pwd = Transform(My.Settings.dpwd, "123")
                             End If
-                            strCon = "Data Source=" & wtk116 & ";Initial Catalog=" & wser & ";User ID=" & uid & ";Password=" & pmd
+                            strCon = "Data Source=" & dbsetting & ";Initial Catalog=" & catalog & ";User ID=" & uid & ";Password=" & pwd
                         End If
                         If strCon.Trim.Length > 0 Then
                             cn = New SqlClient.SqlConnection(strCon)
@@ -243,7 +243,7 @@ Partial Module Common
                             If cn.State = ConnectionState.Open Then
                                 Dim wh As String = "Admin"
                                 If wname.Trim.Length > 0 Then wh = wname
-                                Dim sql As String = "SELECT * FROM [" & wser.Replace("]", "]]") & "].[dbo].[TBL_CHECK_IN] WHERE WNAME=@wname"
+                                Dim sql As String = "SELECT * FROM [" & catalog.Replace("]", "]]") & "].[dbo].[TBL_CHECK_IN] WHERE WNAME=@wname"
                                 Dim cmd As New SqlClient.SqlCommand(sql, cn)
                                 cmd.Parameters.AddWithValue("@wname", wh)
                                 Dim reader As SqlClient.SqlDataReader
@@ -278,16 +278,16 @@ Partial Module Common
         Try
             Dim ret As Boolean = False
             If Not String.IsNullOrEmpty(My.Settings.dtkey) Then
-                Dim wtk116 As String = Transform(My.Settings.dtkey, "123")
-                If (wtk116.Trim = "A") Then
+                Dim dbsetting As String = Transform(My.Settings.dtkey, "123")
+                If (dbsetting.Trim = "A") Then
                     If My.Settings.dpkey.Trim.Length > 0 Then
-                        wtk116 = Transform(My.Settings.dpkey, "123")
+                        dbsetting = Transform(My.Settings.dpkey, "123")
                     Else
-                        wtk116 = ""
+                        dbsetting = ""
                     End If
-                    If wtk116.Trim.Length > 0 Then
+                    If dbsetting.Trim.Length > 0 Then
                         Using conn_ As New System.Data.OleDb.OleDbConnection
-                        conn_.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" & wtk116 & """;Persist Security Info=False;"
+                        conn_.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" & dbsetting & """;Persist Security Info=False;"
                         conn_.Open()
                         If conn_.State = ConnectionState.Open Then
                             Dim wh As String = "Admin"
@@ -311,40 +311,40 @@ Partial Module Common
                         End If
                         End Using
                     End If
-                ElseIf wtk116.Trim = "S" Then
-                    wtk116 = Transform(My.Settings.dpkey, "123")
-                    If wtk116.Trim.Length > 0 Then
+                ElseIf dbsetting.Trim = "S" Then
+                    dbsetting = Transform(My.Settings.dpkey, "123")
+                    If dbsetting.Trim.Length > 0 Then
                         Dim cn As SqlClient.SqlConnection
                         Dim strCon As String
-                        Dim wser As String = ""
+                        Dim catalog As String = ""
                         If My.Settings.dsvr.Trim.Length > 0 Then
-                            wser = Transform(My.Settings.dsvr, "123")
+                            catalog = Transform(My.Settings.dsvr, "123")
                         Else
-                            wser = ""
+                            catalog = ""
                         End If
                         Dim uid As String = ""
-                        Dim pmd As String = ""
+                        Dim pwd As String = ""
 
                         If My.Settings.daun.Trim.Length > 0 Then
                             If Transform(My.Settings.daun, "123") = "yes" Then
-                                strCon = "Data Source=" & wtk116 & ";Initial Catalog=" & wser & ";Integrated Security=SSPI"
+                                strCon = "Data Source=" & dbsetting & ";Initial Catalog=" & catalog & ";Integrated Security=SSPI"
                             Else
                                 If My.Settings.dun.Trim.Length > 0 Then
                                     uid = Transform(My.Settings.dun, "123")
                                 End If
                                 If My.Settings.dpwd.Trim.Length > 0 Then
-                                    pmd = Transform(My.Settings.dpwd, "123")
+                                    pwd = Transform(My.Settings.dpwd, "123")
                                 End If
-                                strCon = "Data Source=" & wtk116 & ";Initial Catalog=" & wser & ";User ID=" & uid & ";Password=" & pmd
+                                strCon = "Data Source=" & dbsetting & ";Initial Catalog=" & catalog & ";User ID=" & uid & ";Password=" & pwd
                             End If
                         Else
                             If My.Settings.dun.Trim.Length > 0 Then
                                 uid = Transform(My.Settings.dun, "123")
                             End If
                             If My.Settings.dpwd.Trim.Length > 0 Then
-                                pmd = Transform(My.Settings.dpwd, "123")
+                                pwd = Transform(My.Settings.dpwd, "123")
                             End If
-                            strCon = "Data Source=" & wtk116 & ";Initial Catalog=" & wser & ";User ID=" & uid & ";Password=" & pmd
+                            strCon = "Data Source=" & dbsetting & ";Initial Catalog=" & catalog & ";User ID=" & uid & ";Password=" & pwd
                         End If
                         If strCon.Trim.Length > 0 Then
                             cn = New SqlClient.SqlConnection(strCon)
@@ -353,7 +353,7 @@ Partial Module Common
                             If cn.State = ConnectionState.Open Then
                                 Dim wh As String = "Admin"
                                 If wname.Trim.Length > 0 Then wh = wname
-                                Dim sql As String = "SELECT * FROM [" & wser.Replace("]", "]]") & "].[dbo].[TBL_CHECK_OUT] WHERE WNAME=@wname"
+                                Dim sql As String = "SELECT * FROM [" & catalog.Replace("]", "]]") & "].[dbo].[TBL_CHECK_OUT] WHERE WNAME=@wname"
                                 Dim cmd As New SqlClient.SqlCommand(sql, cn)
                                 cmd.Parameters.AddWithValue("@wname", wh)
                                 Dim reader As SqlClient.SqlDataReader
@@ -388,16 +388,16 @@ Partial Module Common
     Public Sub RetrieveCheckinDefaults(obj As Main)
         Try
             If Not String.IsNullOrEmpty(My.Settings.dtkey) Then
-                Dim wtk116 As String = Transform(My.Settings.dtkey, "123")
-                If (wtk116.Trim = "A") Then
+                Dim dbsetting As String = Transform(My.Settings.dtkey, "123")
+                If (dbsetting.Trim = "A") Then
                     If My.Settings.dpkey.Trim.Length > 0 Then
-                        wtk116 = Transform(My.Settings.dpkey, "123")
+                        dbsetting = Transform(My.Settings.dpkey, "123")
                     Else
-                        wtk116 = ""
+                        dbsetting = ""
                     End If
-                    If wtk116.Trim.Length > 0 Then
+                    If dbsetting.Trim.Length > 0 Then
                         Using conn_ As New System.Data.OleDb.OleDbConnection
-                        conn_.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" & wtk116 & """;Persist Security Info=False;"
+                        conn_.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" & dbsetting & """;Persist Security Info=False;"
                         conn_.Open()
                         If conn_.State = ConnectionState.Open Then
                             Dim wh As String = "Admin"
@@ -427,40 +427,40 @@ Partial Module Common
                         End If
                         End Using
                     End If
-                ElseIf wtk116.Trim = "S" Then
-                    wtk116 = Transform(My.Settings.dpkey, "123")
-                    If wtk116.Trim.Length > 0 Then
+                ElseIf dbsetting.Trim = "S" Then
+                    dbsetting = Transform(My.Settings.dpkey, "123")
+                    If dbsetting.Trim.Length > 0 Then
                         Dim cn As SqlClient.SqlConnection
                         Dim strCon As String
-                        Dim wser As String = ""
+                        Dim catalog As String = ""
                         If My.Settings.dsvr.Trim.Length > 0 Then
-                            wser = Transform(My.Settings.dsvr, "123")
+                            catalog = Transform(My.Settings.dsvr, "123")
                         Else
-                            wser = ""
+                            catalog = ""
                         End If
                         Dim uid As String = ""
-                        Dim pmd As String = ""
+                        Dim pwd As String = ""
 
                         If My.Settings.daun.Trim.Length > 0 Then
                             If Transform(My.Settings.daun, "123") = "yes" Then
-                                strCon = "Data Source=" & wtk116 & ";Initial Catalog=" & wser & ";Integrated Security=SSPI"
+                                strCon = "Data Source=" & dbsetting & ";Initial Catalog=" & catalog & ";Integrated Security=SSPI"
                             Else
                                 If My.Settings.dun.Trim.Length > 0 Then
                                     uid = Transform(My.Settings.dun, "123")
                                 End If
                                 If My.Settings.dpwd.Trim.Length > 0 Then
-                                    pmd = Transform(My.Settings.dpwd, "123")
+                                    pwd = Transform(My.Settings.dpwd, "123")
                                 End If
-                                strCon = "Data Source=" & wtk116 & ";Initial Catalog=" & wser & ";User ID=" & uid & ";Password=" & pmd
+                                strCon = "Data Source=" & dbsetting & ";Initial Catalog=" & catalog & ";User ID=" & uid & ";Password=" & pwd
                             End If
                         Else
                             If My.Settings.dun.Trim.Length > 0 Then
                                 uid = Transform(My.Settings.dun, "123")
                             End If
                             If My.Settings.dpwd.Trim.Length > 0 Then
-                                pmd = Transform(My.Settings.dpwd, "123")
+                                pwd = Transform(My.Settings.dpwd, "123")
                             End If
-                            strCon = "Data Source=" & wtk116 & ";Initial Catalog=" & wser & ";User ID=" & uid & ";Password=" & pmd
+                            strCon = "Data Source=" & dbsetting & ";Initial Catalog=" & catalog & ";User ID=" & uid & ";Password=" & pwd
                         End If
                         If strCon.Trim.Length > 0 Then
                             cn = New SqlClient.SqlConnection(strCon)
@@ -469,7 +469,7 @@ Partial Module Common
                             If cn.State = ConnectionState.Open Then
                                 Dim wh As String = "Admin"
                                 If wname.Trim.Length > 0 Then wh = wname
-                                Dim sql As String = "SELECT * FROM [" & wser.Replace("]", "]]") & "].[dbo].[TBL_CHECK_IN] WHERE WNAME=@wname"
+                                Dim sql As String = "SELECT * FROM [" & catalog.Replace("]", "]]") & "].[dbo].[TBL_CHECK_IN] WHERE WNAME=@wname"
                                 Dim cmd As New SqlClient.SqlCommand(sql, cn)
                                 cmd.Parameters.AddWithValue("@wname", wh)
                                 Dim reader As SqlClient.SqlDataReader
@@ -504,16 +504,16 @@ Partial Module Common
         Try
             Dim ret As Boolean = False
             If Not String.IsNullOrEmpty(My.Settings.dtkey) Then
-                Dim wtk116 As String = Transform(My.Settings.dtkey, "123")
-                If (wtk116.Trim = "A") Then
+                Dim dbsetting As String = Transform(My.Settings.dtkey, "123")
+                If (dbsetting.Trim = "A") Then
                     If My.Settings.dpkey.Trim.Length > 0 Then
-                        wtk116 = Transform(My.Settings.dpkey, "123")
+                        dbsetting = Transform(My.Settings.dpkey, "123")
                     Else
-                        wtk116 = ""
+                        dbsetting = ""
                     End If
-                    If wtk116.Trim.Length > 0 Then
+                    If dbsetting.Trim.Length > 0 Then
                         Using conn_ As New System.Data.OleDb.OleDbConnection
-                        conn_.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" & wtk116 & """;Persist Security Info=False;"
+                        conn_.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=""" & dbsetting & """;Persist Security Info=False;"
                         conn_.Open()
                         If conn_.State = ConnectionState.Open Then
                             Dim wh As String = "Admin"
@@ -534,40 +534,40 @@ Partial Module Common
                         End If
                         End Using
                     End If
-                ElseIf wtk116.Trim = "S" Then
-                    wtk116 = Transform(My.Settings.dpkey, "123")
-                    If wtk116.Trim.Length > 0 Then
+                ElseIf dbsetting.Trim = "S" Then
+                    dbsetting = Transform(My.Settings.dpkey, "123")
+                    If dbsetting.Trim.Length > 0 Then
                         Dim cn As SqlClient.SqlConnection
                         Dim strCon As String
-                        Dim wser As String = ""
+                        Dim catalog As String = ""
                         If My.Settings.dsvr.Trim.Length > 0 Then
-                            wser = Transform(My.Settings.dsvr, "123")
+                            catalog = Transform(My.Settings.dsvr, "123")
                         Else
-                            wser = ""
+                            catalog = ""
                         End If
                         Dim uid As String = ""
-                        Dim pmd As String = ""
+                        Dim pwd As String = ""
 
                         If My.Settings.daun.Trim.Length > 0 Then
                             If Transform(My.Settings.daun, "123") = "yes" Then
-                                strCon = "Data Source=" & wtk116 & ";Initial Catalog=" & wser & ";Integrated Security=SSPI"
+                                strCon = "Data Source=" & dbsetting & ";Initial Catalog=" & catalog & ";Integrated Security=SSPI"
                             Else
                                 If My.Settings.dun.Trim.Length > 0 Then
                                     uid = Transform(My.Settings.dun, "123")
                                 End If
                                 If My.Settings.dpwd.Trim.Length > 0 Then
-                                    pmd = Transform(My.Settings.dpwd, "123")
+                                    pwd = Transform(My.Settings.dpwd, "123")
                                 End If
-                                strCon = "Data Source=" & wtk116 & ";Initial Catalog=" & wser & ";User ID=" & uid & ";Password=" & pmd
+                                strCon = "Data Source=" & dbsetting & ";Initial Catalog=" & catalog & ";User ID=" & uid & ";Password=" & pwd
                             End If
                         Else
                             If My.Settings.dun.Trim.Length > 0 Then
                                 uid = Transform(My.Settings.dun, "123")
                             End If
                             If My.Settings.dpwd.Trim.Length > 0 Then
-                                pmd = Transform(My.Settings.dpwd, "123")
+                                pwd = Transform(My.Settings.dpwd, "123")
                             End If
-                            strCon = "Data Source=" & wtk116 & ";Initial Catalog=" & wser & ";User ID=" & uid & ";Password=" & pmd
+                            strCon = "Data Source=" & dbsetting & ";Initial Catalog=" & catalog & ";User ID=" & uid & ";Password=" & pwd
                         End If
                         If strCon.Trim.Length > 0 Then
                             cn = New SqlClient.SqlConnection(strCon)
@@ -576,7 +576,7 @@ Partial Module Common
                             If cn.State = ConnectionState.Open Then
                                 Dim wh As String = "Admin"
                                 If wname.Trim.Length > 0 Then wh = wname
-                                Dim sql As String = "SELECT * FROM [" & wser.Replace("]", "]]") & "].[dbo].[TBL_CHECK_IN] WHERE WNAME=@wname"
+                                Dim sql As String = "SELECT * FROM [" & catalog.Replace("]", "]]") & "].[dbo].[TBL_CHECK_IN] WHERE WNAME=@wname"
                                 Dim cmd As New SqlClient.SqlCommand(sql, cn)
                                 cmd.Parameters.AddWithValue("@wname", wh)
                                 Dim reader As SqlClient.SqlDataReader
