@@ -2,7 +2,7 @@ Partial Module Common
     ''' <summary>
     ''' Looks up the current visit and, if it is still open, applies the workstation's check-out
     ''' rule. That may write VISIT_OUT, and it then sets Button9 and Button56 visibility on obj.
-    ''' With an empty dtkey, or a device value other than "A" or "S", nothing happens.
+    ''' With an empty dtkey, or one that decodes to neither "A" nor "S", nothing happens.
     ''' </summary>
     Public Sub DetermineCheckinoutStatus(ByVal obj As Main)
         ' Any exception (unparsable date text, a non-numeric B_OPTION or CQUAN, a failed
@@ -13,8 +13,8 @@ Partial Module Common
                 ' Settings values pass through Transform with the same second argument before use.
                 ' The result picks the back end: "A" uses the ACE OLE DB provider on a file, and
                 ' "S" uses SQL Server.
-                Dim device As String = Transform(My.Settings.dtkey, "123")
-                If device.Trim = "A" Then
+                Dim db_platform As String = Transform(My.Settings.dtkey, "123")
+                If db_platform.Trim = "A" Then
                     Dim dbpath As String = ""
                     ' An empty dpkey leaves dbpath empty, and this branch then does nothing.
                     If My.Settings.dpkey.Trim.Length > 0 Then
@@ -277,26 +277,26 @@ Partial Module Common
                         End If
                         End Using
                     End If
-                ElseIf device.Trim = "S" Then
-                    ' In this branch dbpath is used as the SQL Server Data Source. sschecksvr is
+                ElseIf db_platform.Trim = "S" Then
+                    ' In this branch dbpath is used as the SQL Server Data Source. catalog is
                     ' used as both the Initial Catalog and the database part of every table name.
                     Dim dbpath As String = Transform(My.Settings.dpkey, "123")
                     If dbpath.Trim.Length > 0 Then
-                        Dim sschecksvr As String = ""
+                        Dim catalog As String = ""
                         If My.Settings.dsvr.Trim.Length > 0 Then
-                            sschecksvr = Transform(My.Settings.dsvr, "123")
+                            catalog = Transform(My.Settings.dsvr, "123")
                         Else
-                            sschecksvr = ""
+                            catalog = ""
                         End If
                         Dim ssid As String = ""
                         Dim sspwd As String = ""
-                        Dim chkdet As String
+                        Dim constr As String
                         If My.Settings.daun.Trim.Length > 0 Then
                             ' Windows integrated security is chosen only when Transform returns
                             ' exactly "yes". Any other value, or an empty daun, uses User ID and
                             ' Password, which are empty strings if dun or dpwd is unset.
                             If Transform(My.Settings.daun, "123") = "yes" Then
-                                chkdet = "Data Source=" & dbpath & ";Initial Catalog=" & sschecksvr & ";Integrated Security=SSPI"
+                                constr = "Data Source=" & dbpath & ";Initial Catalog=" & catalog & ";Integrated Security=SSPI"
                             Else
                                 If My.Settings.dun.Trim.Length > 0 Then
                                     ssid = Transform(My.Settings.dun, "123")
@@ -304,7 +304,7 @@ Partial Module Common
                                 If My.Settings.dpwd.Trim.Length > 0 Then
                                     sspwd = Transform(My.Settings.dpwd, "123")
                                 End If
-                                chkdet = "Data Source=" & dbpath & ";Initial Catalog=" & sschecksvr & ";User ID=" & ssid & ";Password=" & sspwd
+                                constr = "Data Source=" & dbpath & ";Initial Catalog=" & catalog & ";User ID=" & ssid & ";Password=" & sspwd
                             End If
                         Else
                             If My.Settings.dun.Trim.Length > 0 Then
@@ -313,11 +313,11 @@ Partial Module Common
                             If My.Settings.dpwd.Trim.Length > 0 Then
                                 sspwd = Transform(My.Settings.dpwd, "123")
                             End If
-                            chkdet = "Data Source=" & dbpath & ";Initial Catalog=" & sschecksvr & ";User ID=" & ssid & ";Password=" & sspwd
+                            constr = "Data Source=" & dbpath & ";Initial Catalog=" & catalog & ";User ID=" & ssid & ";Password=" & sspwd
                         End If
-                        If chkdet.Trim.Length > 0 Then
+                        If constr.Trim.Length > 0 Then
                             Dim conn As SqlClient.SqlConnection
-                            conn = New SqlClient.SqlConnection(chkdet)
+                            conn = New SqlClient.SqlConnection(constr)
                             Using conn
                             conn.Open()
                             If conn.State = ConnectionState.Open Then
@@ -325,7 +325,7 @@ Partial Module Common
                                 Dim cout As String = ""
                                 ' The catalog name is placed inside brackets to form a three-part
                                 ' table name, while the visit ID is bound as @visitid.
-                                Dim chkSql As String = "SELECT * FROM [" & sschecksvr & "].[dbo].[TBL_VISIT_HISTORY] Where VISIT_ID=@visitid"
+                                Dim chkSql As String = "SELECT * FROM [" & catalog & "].[dbo].[TBL_VISIT_HISTORY] Where VISIT_ID=@visitid"
                                 Dim chkCmd As SqlClient.SqlCommand = New SqlClient.SqlCommand(chkSql, conn)
                                 chkCmd.Parameters.AddWithValue("@visitid", visitid)
                                 Dim chkReader As SqlClient.SqlDataReader = chkCmd.ExecuteReader()
@@ -344,7 +344,7 @@ Partial Module Common
                                         If wname.Trim.Length > 0 Then
                                             wn = wname
                                         End If
-                                        chkSql = "SELECT * FROM [" & sschecksvr & "].[dbo].[TBL_CHECK_OUT] WHERE WNAME=@wname"
+                                        chkSql = "SELECT * FROM [" & catalog & "].[dbo].[TBL_CHECK_OUT] WHERE WNAME=@wname"
                                         chkCmd.CommandText = chkSql
                                         ' Clearing the parameters leaves only @wname bound for the
                                         ' rule query.
@@ -366,16 +366,16 @@ Partial Module Common
                                                     ' current time.
                                                     If cunit.Trim = "Minutes" Then
                                                         If Convert.ToDateTime(Date.Now.ToString) > Convert.ToDateTime(Convert.ToDateTime(cin).ToString).AddMinutes(CType(cquan, Integer)) Then
-                                                            ' A second connection with the same chkdet is needed
+                                                            ' A second connection with the same constr is needed
                                                             ' because chkReader keeps conn busy while the rule
                                                             ' rows are read.
                                                             Dim newconn As SqlClient.SqlConnection
                                                             newconn = New SqlClient.SqlConnection
                                                             Using newconn
-                                                            newconn.ConnectionString = chkdet
+                                                            newconn.ConnectionString = constr
                                                             newconn.Open()
                                                             If newconn.State = ConnectionState.Open Then
-                                                                Dim updsql As String = "Update [" & sschecksvr & "].[dbo].[TBL_VISIT_HISTORY] Set VISIT_OUT=@visitout WHERE VISIT_ID=@visitid"
+                                                                Dim updsql As String = "Update [" & catalog & "].[dbo].[TBL_VISIT_HISTORY] Set VISIT_OUT=@visitout WHERE VISIT_ID=@visitid"
                                                                 Dim Cmd = New SqlClient.SqlCommand(updsql, newconn)
                                                                 Cmd.Parameters.AddWithValue("@visitout", Convert.ToDateTime(Convert.ToDateTime(cin).ToString).AddMinutes(CType(cquan, Integer)))
                                                                 Cmd.Parameters.AddWithValue("@visitid", visitid)
@@ -397,10 +397,10 @@ Partial Module Common
                                                             Dim newconn As SqlClient.SqlConnection
                                                             newconn = New SqlClient.SqlConnection
                                                             Using newconn
-                                                            newconn.ConnectionString = chkdet
+                                                            newconn.ConnectionString = constr
                                                             newconn.Open()
                                                             If newconn.State = ConnectionState.Open Then
-                                                                Dim updsql As String = "Update [" & sschecksvr & "].[dbo].[TBL_VISIT_HISTORY] Set VISIT_OUT=@visitout WHERE VISIT_ID=@visitid"
+                                                                Dim updsql As String = "Update [" & catalog & "].[dbo].[TBL_VISIT_HISTORY] Set VISIT_OUT=@visitout WHERE VISIT_ID=@visitid"
                                                                 Dim Cmd = New SqlClient.SqlCommand(updsql, newconn)
                                                                 Cmd.Parameters.AddWithValue("@visitout", Convert.ToDateTime(Convert.ToDateTime(cin).ToString).AddHours(CType(cquan, Integer)))
                                                                 Cmd.Parameters.AddWithValue("@visitid", visitid)
@@ -420,10 +420,10 @@ Partial Module Common
                                                             Dim newconn As SqlClient.SqlConnection
                                                             newconn = New SqlClient.SqlConnection
                                                             Using newconn
-                                                            newconn.ConnectionString = chkdet
+                                                            newconn.ConnectionString = constr
                                                             newconn.Open()
                                                             If newconn.State = ConnectionState.Open Then
-                                                                Dim updsql As String = "Update [" & sschecksvr & "].[dbo].[TBL_VISIT_HISTORY] Set VISIT_OUT=@visitout WHERE VISIT_ID=@visitid"
+                                                                Dim updsql As String = "Update [" & catalog & "].[dbo].[TBL_VISIT_HISTORY] Set VISIT_OUT=@visitout WHERE VISIT_ID=@visitid"
                                                                 Dim Cmd = New SqlClient.SqlCommand(updsql, newconn)
                                                                 Cmd.Parameters.AddWithValue("@visitout", Convert.ToDateTime(Convert.ToDateTime(cin).ToString).AddSeconds(CType(cquan, Integer)))
                                                                 Cmd.Parameters.AddWithValue("@visitid", visitid)
@@ -449,10 +449,10 @@ Partial Module Common
                                                         Dim newconn As SqlClient.SqlConnection
                                                         newconn = New SqlClient.SqlConnection
                                                         Using newconn
-                                                        newconn.ConnectionString = chkdet
+                                                        newconn.ConnectionString = constr
                                                         newconn.Open()
                                                         If newconn.State = ConnectionState.Open Then
-                                                            Dim updsql As String = "Update [" & sschecksvr & "].[dbo].[TBL_VISIT_HISTORY] Set VISIT_OUT=@visitout WHERE VISIT_ID=@visitid"
+                                                            Dim updsql As String = "Update [" & catalog & "].[dbo].[TBL_VISIT_HISTORY] Set VISIT_OUT=@visitout WHERE VISIT_ID=@visitid"
                                                             Dim Cmd = New SqlClient.SqlCommand(updsql, newconn)
                                                             Cmd.Parameters.AddWithValue("@visitout", [cdate])
                                                             Cmd.Parameters.AddWithValue("@visitid", visitid)
@@ -473,10 +473,10 @@ Partial Module Common
                                                                 Dim newconn As SqlClient.SqlConnection
                                                                 newconn = New SqlClient.SqlConnection
                                                                 Using newconn
-                                                                newconn.ConnectionString = chkdet
+                                                                newconn.ConnectionString = constr
                                                                 newconn.Open()
                                                                 If newconn.State = ConnectionState.Open Then
-                                                                    Dim updsql As String = "Update [" & sschecksvr & "].[dbo].[TBL_VISIT_HISTORY] Set VISIT_OUT=@visitout WHERE VISIT_ID=@visitid"
+                                                                    Dim updsql As String = "Update [" & catalog & "].[dbo].[TBL_VISIT_HISTORY] Set VISIT_OUT=@visitout WHERE VISIT_ID=@visitid"
                                                                     Dim Cmd = New SqlClient.SqlCommand(updsql, newconn)
                                                                     Cmd.Parameters.AddWithValue("@visitout", [cdate])
                                                                     Cmd.Parameters.AddWithValue("@visitid", visitid)
