@@ -15,10 +15,10 @@ Partial Module Common
             ' falls through as a failed save.
             AddTrack = False
             If Not String.IsNullOrEmpty(My.Settings.dtkey) Then
-                Dim ser_chk As String = Transform(My.Settings.dtkey, "123")
+                Dim db_platform As String = Transform(My.Settings.dtkey, "123")
 
                 ' "A" selects the local Access file named by dpkey; "S" selects SQL Server.
-                If ser_chk.Trim = "A" Then
+                If db_platform.Trim = "A" Then
                     Dim db_path As String = ""
                     If My.Settings.dpkey.Trim.Length > 0 Then
                         db_path = Transform(My.Settings.dpkey, "123")
@@ -87,7 +87,7 @@ Partial Module Common
                         End If
                         End Using
                     End If
-                ElseIf ser_chk.Trim = "S" Then
+                ElseIf db_platform.Trim = "S" Then
                     ' In this branch dpkey supplies the SQL Server Data Source. dsvr supplies the
                     ' catalog, which is used both as Initial Catalog and as the database part of
                     ' the table name.
@@ -102,27 +102,27 @@ Partial Module Common
                         Dim db_un As String = ""
                         Dim db_pwd As String = ""
 
-                        Dim connetionString As String
+                        Dim connectionString As String
                         If My.Settings.daun.Trim.Length > 0 Then
                             Dim db_auth As String = Transform(My.Settings.daun, "123")
                             ' Windows authentication is used only when daun transforms to exactly
                             ' "yes". Any other value, or an empty daun, uses dun and dpwd, and
                             ' either one stays empty if its setting is blank.
                             If db_auth = "yes" Then
-                                connetionString = "Data Source=" & db_path & ";Initial Catalog=" & db_svr & ";Integrated Security=SSPI"
+                                connectionString = "Data Source=" & db_path & ";Initial Catalog=" & db_svr & ";Integrated Security=SSPI"
                             Else
                                 If My.Settings.dun.Trim.Length > 0 Then db_un = Transform(My.Settings.dun, "123")
                                 If My.Settings.dpwd.Trim.Length > 0 Then db_pwd = Transform(My.Settings.dpwd, "123")
-                                connetionString = "Data Source=" & db_path & ";Initial Catalog=" & db_svr & ";User ID=" & db_un & ";Password=" & db_pwd
+                                connectionString = "Data Source=" & db_path & ";Initial Catalog=" & db_svr & ";User ID=" & db_un & ";Password=" & db_pwd
                             End If
                         Else
                             If My.Settings.dun.Trim.Length > 0 Then db_un = Transform(My.Settings.dun, "123")
                             If My.Settings.dpwd.Trim.Length > 0 Then db_pwd = Transform(My.Settings.dpwd, "123")
-                            connetionString = "Data Source=" & db_path & ";Initial Catalog=" & db_svr & ";User ID=" & db_un & ";Password=" & db_pwd
+                            connectionString = "Data Source=" & db_path & ";Initial Catalog=" & db_svr & ";User ID=" & db_un & ";Password=" & db_pwd
                         End If
 
-                        If connetionString.Trim.Length > 0 Then
-                            Using db_con As SqlConnection = New SqlConnection(connetionString)
+                        If connectionString.Trim.Length > 0 Then
+                            Using db_con As SqlConnection = New SqlConnection(connectionString)
                             db_con.Open()
                             If db_con.State = ConnectionState.Open Then
                                 Dim strSQL_Save As String = ""
