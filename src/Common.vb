@@ -235,9 +235,9 @@ Partial Module Common
                 ReDim sqluparray(num_rows)
                 For ie As Integer = 1 To num_rows
                     ' loop for num_rows excluding column names row
-                    Dim uQry1 As String = "", iQry1 As String = "", iQry2 As String = "", mauth As String = "", hp As String = "", add1 As String = "", add2 As String = "", city As String = "", pstate As String = "", uzip As String = "", uclass As String = "", uaddon As String = "", usd As String = ""
+                    Dim uQry1 As String = "", iQry1 As String = "", iQry2 As String = "", mauth As String = "", hp As String = "", add1 As String = "", add2 As String = "", city As String = "", pstate As String = "", uzip As String = "", uclass As String = "", email As String = "", notes As String = ""
 
-                    Dim marr As String = "", p1 As String = "", p2 As String = "", eDate As String = "", aid As String = ""
+                    Dim enrollDate As String = "", p1 As String = "", p2 As String = "", eDate As String = "", aid As String = ""
                     linkarray = lkstr.Split(",")
                     For lia = 0 To UBound(linkarray)
                         selarray = linkarray(lia).Split("-")
@@ -289,23 +289,23 @@ Partial Module Common
                             End If
                             If hdstr.ToLower.Contains("enroll_date") = True Then
                                 If colstr.Trim.Length = 0 Then
-                                    marr = Date.Now.ToString("MM/dd/yyyy")
+                                    enrollDate = Date.Now.ToString("MM/dd/yyyy")
                                 Else
-                                    marr = colstr
+                                    enrollDate = colstr
                                 End If
-                                Dim eD As String = DateAdd(DateInterval.Year, 1, CDate(marr)).ToString("MM/dd/yyyy")
+                                Dim eD As String = DateAdd(DateInterval.Year, 1, CDate(enrollDate)).ToString("MM/dd/yyyy")
                                 iQry1 += hdstr + ","
                                 If Transform(My.Settings.dtkey, "123") = "A" Then
-                                    iQry2 += "#" + Convert.ToDateTime(marr) + "#,"
+                                    iQry2 += "#" + Convert.ToDateTime(enrollDate) + "#,"
                                 Else
-                                    iQry2 += "'" + Convert.ToDateTime(marr) + "',"
+                                    iQry2 += "'" + Convert.ToDateTime(enrollDate) + "',"
                                 End If
                             Else
 
                                 If hdstr.ToLower.Contains("exp_date") = True Then
                                     If colstr.Trim.Length = 0 Then
                                         ' A year after the enroll date, or after today when that is not read yet.
-                                        eDate = DateAdd(DateInterval.Year, 1, If(marr.Length = 0, Date.Now, CDate(marr))).ToString("MM/dd/yyyy")
+                                        eDate = DateAdd(DateInterval.Year, 1, If(enrollDate.Length = 0, Date.Now, CDate(enrollDate))).ToString("MM/dd/yyyy")
                                         colstr = eDate
                                     Else
                                         eDate = colstr
@@ -364,16 +364,16 @@ Partial Module Common
                                 End If
                                 If hdstr.ToLower.Contains("email") = True Then
                                     If colstr.Trim.Length > 0 Then
-                                        uaddon = colstr.Trim
+                                        email = colstr.Trim
                                     Else
-                                        uaddon = " "
+                                        email = " "
                                     End If
                                 End If
                                 If hdstr.ToLower.Contains("notes") = True Then
                                     If colstr.Trim.Length > 0 Then
-                                        usd = colstr.Trim
+                                        notes = colstr.Trim
                                     Else
-                                        usd = " "
+                                        notes = " "
                                     End If
                                 End If
                                 iQry1 += hdstr + ","
@@ -406,17 +406,17 @@ Partial Module Common
                         If Transform(My.Settings.dtkey, "123") = "A" Then
                             sqlinsarray(sqlinsarraycount) = "Insert Into TBL_MEMBERS (" + iQry1 + ") Values(" + iQry2 + ")|" + aid
                             If p1.Trim.Length > 0 Then
-                                sqluparray(sqluparraycount) = "Update TBL_MEMBERS Set NOTES = '" + usd + "', EMAIL = '" + uaddon + "', CLASS = '" + uclass + "', ZIP = '" + uzip + "', STATE = '" + pstate + "', CITY = '" + city + "', ADDRESS1 = '" + add1 + "', ADDRESS2 = '" + add2 + "', HOME_PHONE = '" + hp + "', MEMBER_AUTH = '" + mauth + "', PHOTO_1 =(" + uQry1 + ") Where AUX_ID ='" + aid + "'"
+                                sqluparray(sqluparraycount) = "Update TBL_MEMBERS Set NOTES = '" + notes + "', EMAIL = '" + email + "', CLASS = '" + uclass + "', ZIP = '" + uzip + "', STATE = '" + pstate + "', CITY = '" + city + "', ADDRESS1 = '" + add1 + "', ADDRESS2 = '" + add2 + "', HOME_PHONE = '" + hp + "', MEMBER_AUTH = '" + mauth + "', PHOTO_1 =(" + uQry1 + ") Where AUX_ID ='" + aid + "'"
                             Else
-                                sqluparray(sqluparraycount) = "Update TBL_MEMBERS Set NOTES = '" + usd + "', EMAIL = '" + uaddon + "', CLASS = '" + uclass + "', ZIP = '" + uzip + "', STATE = '" + pstate + "', CITY = '" + city + "', ADDRESS1 = '" + add1 + "', ADDRESS2 = '" + add2 + "', HOME_PHONE = '" + hp + "', MEMBER_AUTH = '" + mauth + "' Where AUX_ID ='" + aid + "'"
+                                sqluparray(sqluparraycount) = "Update TBL_MEMBERS Set NOTES = '" + notes + "', EMAIL = '" + email + "', CLASS = '" + uclass + "', ZIP = '" + uzip + "', STATE = '" + pstate + "', CITY = '" + city + "', ADDRESS1 = '" + add1 + "', ADDRESS2 = '" + add2 + "', HOME_PHONE = '" + hp + "', MEMBER_AUTH = '" + mauth + "' Where AUX_ID ='" + aid + "'"
                             End If
                         Else
                             sqlinsarray(sqlinsarraycount) = "Insert Into [" + Transform(My.Settings.dsvr, "123") + "].[dbo].[TBL_MEMBERS] (" + iQry1 + ") Values(" + iQry2 + ")|" + aid
                             'Update Query
                             If p1.Trim.Length > 0 Then
-                                sqluparray(sqluparraycount) = "Update [" + Transform(My.Settings.dsvr, "123") + "].[dbo].[TBL_MEMBERS] Set NOTES = '" + usd + "', EMAIL = '" + uaddon + "', CLASS = '" + uclass + "', ZIP = '" + uzip + "', STATE = '" + pstate + "', CITY = '" + city + "', ADDRESS1 = '" + add1 + "', ADDRESS2 = '" + add2 + "', HOME_PHONE = '" + hp + "', MEMBER_AUTH = '" + mauth + "', PHOTO_1 =(" + uQry1 + ") Where AUX_ID ='" + aid + "'"
+                                sqluparray(sqluparraycount) = "Update [" + Transform(My.Settings.dsvr, "123") + "].[dbo].[TBL_MEMBERS] Set NOTES = '" + notes + "', EMAIL = '" + email + "', CLASS = '" + uclass + "', ZIP = '" + uzip + "', STATE = '" + pstate + "', CITY = '" + city + "', ADDRESS1 = '" + add1 + "', ADDRESS2 = '" + add2 + "', HOME_PHONE = '" + hp + "', MEMBER_AUTH = '" + mauth + "', PHOTO_1 =(" + uQry1 + ") Where AUX_ID ='" + aid + "'"
                             Else
-                                sqluparray(sqluparraycount) = "Update [" + Transform(My.Settings.dsvr, "123") + "].[dbo].[TBL_MEMBERS] Set NOTES = '" + usd + "', EMAIL = '" + uaddon + "', CLASS = '" + uclass + "', ZIP = '" + uzip + "', STATE = '" + pstate + "', CITY = '" + city + "', ADDRESS1 = '" + add1 + "', ADDRESS2 = '" + add2 + "', HOME_PHONE = '" + hp + "', MEMBER_AUTH = '" + mauth + "' Where AUX_ID ='" + aid + "'"
+                                sqluparray(sqluparraycount) = "Update [" + Transform(My.Settings.dsvr, "123") + "].[dbo].[TBL_MEMBERS] Set NOTES = '" + notes + "', EMAIL = '" + email + "', CLASS = '" + uclass + "', ZIP = '" + uzip + "', STATE = '" + pstate + "', CITY = '" + city + "', ADDRESS1 = '" + add1 + "', ADDRESS2 = '" + add2 + "', HOME_PHONE = '" + hp + "', MEMBER_AUTH = '" + mauth + "' Where AUX_ID ='" + aid + "'"
                             End If
 
                         End If
