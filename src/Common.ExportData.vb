@@ -76,7 +76,7 @@ Partial Module Common
               ' "A,B" becomes [A],[B].
               sql = "SELECT [" & selfields.Replace("]", "]]").Replace(",", "],[") & "] FROM TBL_MEMBERS"
 
-              access_cmd = New OleDbCommand((sql), access_con)
+              access_cmd = New OleDbCommand(sql, access_con)
               access_read = access_cmd.ExecuteReader()
               '
               If access_read.HasRows Then
@@ -220,7 +220,7 @@ Partial Module Common
 
                   sql_sql = "SELECT [" & selected_fields.Replace("]", "]]").Replace(",", "],[") & "] FROM [" & server.Replace("]", "]]") & "].[dbo].[TBL_MEMBERS]"
 
-                  sql_cmd = New SqlCommand((sql_sql), con_sql)
+                  sql_cmd = New SqlCommand(sql_sql, con_sql)
                   sql_read = sql_cmd.ExecuteReader()
                   '
                   If sql_read.HasRows Then

@@ -144,9 +144,7 @@ Partial Module Common
             client.EnableSsl = True
             client.Host = "smtp.sendgrid.net"
 
-            ' This replaces the MailMessage created above. To.Add throws on an empty or malformed
-            ' address, and control moves to the catch.
-            message = New MailMessage()
+            ' To.Add throws on an empty or malformed address, and control moves to the catch.
             message.From = New MailAddress("tracker@checkin.example")
             message.To.Add(email)
             message.Subject = Fname & " " & Lname & " has checked in"

@@ -182,11 +182,9 @@ Module Device
             obj.TextBox10.Text = s_city
             obj.TextBox11.Text = s_state
             obj.TextBox12.Text = s_zip
-            Dim dte As String
             ' "/" in a custom format is replaced by the current culture's date separator, so this
             ' is not always slash-separated.
-            dte = DateTime.Now.ToString("MM/dd/yyyy")
-            obj.MaskedTextBox3.Text = dte
+            obj.MaskedTextBox3.Text = DateTime.Now.ToString("MM/dd/yyyy")
 
             If s_img2 IsNot Nothing Then
                 obj.PictureBox2.Image = s_img2
@@ -292,8 +290,7 @@ Module Device
         Try
             Dim lngRet As Integer
             Dim state As Integer = -1
-            Dim sRegion = "United States"
-            lngRet = IdDataEx.RegionSetDetectionSequence(GetRegionIntValue(sRegion), -1, -1, -1, -1, -1, -1)
+            lngRet = IdDataEx.RegionSetDetectionSequence(GetRegionIntValue("United States"), -1, -1, -1, -1, -1, -1)
             If lngRet < 0 Then
                 IdError(lngRet)
             End If
