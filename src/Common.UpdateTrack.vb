@@ -113,51 +113,51 @@ Partial Module Common
                             ' text, ENROLL_DATE and the rest, then photo, photo2 and MEMBER_ID
                             ' last. Reordering either side puts values in the wrong columns or
                             ' makes the statement fail.
-                            Dim del_cmd As New System.Data.OleDb.OleDbCommand(photosql, cnAC)
-                            del_cmd.Parameters.AddWithValue("@AUX_ID", frm.TextBox40.Text.Trim)
-                            del_cmd.Parameters.AddWithValue("@LNAME", frm.txtLname.Text.Trim)
-                            del_cmd.Parameters.AddWithValue("@FNAME", frm.txtFname.Text.Trim)
+                            Dim upd_cmd As New System.Data.OleDb.OleDbCommand(photosql, cnAC)
+                            upd_cmd.Parameters.AddWithValue("@AUX_ID", frm.TextBox40.Text.Trim)
+                            upd_cmd.Parameters.AddWithValue("@LNAME", frm.txtLname.Text.Trim)
+                            upd_cmd.Parameters.AddWithValue("@FNAME", frm.txtFname.Text.Trim)
                             If frm.txtDob.Text.Trim <> "/  /" Then
                                 ' Convert.ToDateTime parses with the current culture, and text it
                                 ' cannot read throws, so the method returns False.
-                                del_cmd.Parameters.Add("@DOB", OleDbType.Date).Value = Convert.ToDateTime(frm.txtDob.Text.Trim)
+                                upd_cmd.Parameters.Add("@DOB", OleDbType.Date).Value = Convert.ToDateTime(frm.txtDob.Text.Trim)
                             End If
                             ' The enrollment and expiry dates are always converted. A blank or
                             ' partial mask in MaskedTextBox3 or MaskedTextBox2 therefore makes the
                             ' whole save return False.
-                            del_cmd.Parameters.Add("@ENROLL_DATE", OleDbType.Date).Value = Convert.ToDateTime(frm.MaskedTextBox3.Text.Trim)
-                            del_cmd.Parameters.AddWithValue("@MEMBER_AUTH", frm.ComboBox10.Text)
-                            del_cmd.Parameters.AddWithValue("@MI", frm.TextBox24.Text)
-                            del_cmd.Parameters.AddWithValue("@GENDER", frm.ComboBox7.Text)
-                            del_cmd.Parameters.AddWithValue("@ADDRESS1", frm.TextBox8.Text)
-                            del_cmd.Parameters.AddWithValue("@ADDRESS2", frm.TextBox9.Text)
-                            del_cmd.Parameters.AddWithValue("@CITY", frm.TextBox10.Text)
-                            del_cmd.Parameters.AddWithValue("@STATE", frm.TextBox11.Text)
-                            del_cmd.Parameters.AddWithValue("@ZIP", frm.TextBox12.Text)
-                            del_cmd.Parameters.AddWithValue("@HOME_PHONE", frm.TextBox23.Text)
-                            del_cmd.Parameters.AddWithValue("@ALT_PHONE", frm.TextBox25.Text)
-                            del_cmd.Parameters.AddWithValue("@WORK_PHONE", frm.TextBox27.Text)
-                            del_cmd.Parameters.AddWithValue("@WORK_EXT", frm.TextBox29.Text)
-                            del_cmd.Parameters.AddWithValue("@EMER_CONTACT", frm.TextBox28.Text)
-                            del_cmd.Parameters.AddWithValue("@CLASS", frm.ComboBox8.Text)
-                            del_cmd.Parameters.AddWithValue("@EMAIL", frm.TextBox26.Text)
-                            del_cmd.Parameters.AddWithValue("@COMPANY_NAME", frm.TextBox7.Text)
-                            del_cmd.Parameters.AddWithValue("@NOTES", frm.RichTextBox1.Text)
-                            del_cmd.Parameters.Add("@EXP_DATE", OleDbType.Date).Value = Convert.ToDateTime(frm.MaskedTextBox2.Text.Trim)
-                            del_cmd.Parameters.AddWithValue("@DRIVERS_LICENSE", frm.TextBox3.Text)
-                            del_cmd.Parameters.AddWithValue("@SOCIAL_SECURITY", frm.TextBox4.Text)
-                            del_cmd.Parameters.AddWithValue("@CAR_MAKE", frm.TextBox19.Text)
-                            del_cmd.Parameters.AddWithValue("@CAR_MODEL", frm.TextBox18.Text)
-                            del_cmd.Parameters.AddWithValue("@CAR_YEAR", frm.TextBox17.Text)
-                            del_cmd.Parameters.AddWithValue("@CAR_COLOR", frm.TextBox16.Text)
-                            del_cmd.Parameters.AddWithValue("@CAR_LICENSE", frm.TextBox20.Text)
-                            del_cmd.Parameters.AddWithValue("@CUSTOM_1", frm.ComboBox3.Text)
-                            del_cmd.Parameters.AddWithValue("@CUSTOM_2", frm.ComboBox4.Text)
-                            del_cmd.Parameters.AddWithValue("@BOX_1", frm.TextBox5.Text)
-                            del_cmd.Parameters.AddWithValue("@BOX_2", frm.TextBox6.Text)
-                            del_cmd.Parameters.AddWithValue("@LIST_1", frm.ComboBox5.Text)
-                            del_cmd.Parameters.AddWithValue("@LIST_2", frm.ComboBox6.Text)
-                            del_cmd.Parameters.AddWithValue("@COUNTRY", frm.ComboBox29.Text)
+                            upd_cmd.Parameters.Add("@ENROLL_DATE", OleDbType.Date).Value = Convert.ToDateTime(frm.MaskedTextBox3.Text.Trim)
+                            upd_cmd.Parameters.AddWithValue("@MEMBER_AUTH", frm.ComboBox10.Text)
+                            upd_cmd.Parameters.AddWithValue("@MI", frm.TextBox24.Text)
+                            upd_cmd.Parameters.AddWithValue("@GENDER", frm.ComboBox7.Text)
+                            upd_cmd.Parameters.AddWithValue("@ADDRESS1", frm.TextBox8.Text)
+                            upd_cmd.Parameters.AddWithValue("@ADDRESS2", frm.TextBox9.Text)
+                            upd_cmd.Parameters.AddWithValue("@CITY", frm.TextBox10.Text)
+                            upd_cmd.Parameters.AddWithValue("@STATE", frm.TextBox11.Text)
+                            upd_cmd.Parameters.AddWithValue("@ZIP", frm.TextBox12.Text)
+                            upd_cmd.Parameters.AddWithValue("@HOME_PHONE", frm.TextBox23.Text)
+                            upd_cmd.Parameters.AddWithValue("@ALT_PHONE", frm.TextBox25.Text)
+                            upd_cmd.Parameters.AddWithValue("@WORK_PHONE", frm.TextBox27.Text)
+                            upd_cmd.Parameters.AddWithValue("@WORK_EXT", frm.TextBox29.Text)
+                            upd_cmd.Parameters.AddWithValue("@EMER_CONTACT", frm.TextBox28.Text)
+                            upd_cmd.Parameters.AddWithValue("@CLASS", frm.ComboBox8.Text)
+                            upd_cmd.Parameters.AddWithValue("@EMAIL", frm.TextBox26.Text)
+                            upd_cmd.Parameters.AddWithValue("@COMPANY_NAME", frm.TextBox7.Text)
+                            upd_cmd.Parameters.AddWithValue("@NOTES", frm.RichTextBox1.Text)
+                            upd_cmd.Parameters.Add("@EXP_DATE", OleDbType.Date).Value = Convert.ToDateTime(frm.MaskedTextBox2.Text.Trim)
+                            upd_cmd.Parameters.AddWithValue("@DRIVERS_LICENSE", frm.TextBox3.Text)
+                            upd_cmd.Parameters.AddWithValue("@SOCIAL_SECURITY", frm.TextBox4.Text)
+                            upd_cmd.Parameters.AddWithValue("@CAR_MAKE", frm.TextBox19.Text)
+                            upd_cmd.Parameters.AddWithValue("@CAR_MODEL", frm.TextBox18.Text)
+                            upd_cmd.Parameters.AddWithValue("@CAR_YEAR", frm.TextBox17.Text)
+                            upd_cmd.Parameters.AddWithValue("@CAR_COLOR", frm.TextBox16.Text)
+                            upd_cmd.Parameters.AddWithValue("@CAR_LICENSE", frm.TextBox20.Text)
+                            upd_cmd.Parameters.AddWithValue("@CUSTOM_1", frm.ComboBox3.Text)
+                            upd_cmd.Parameters.AddWithValue("@CUSTOM_2", frm.ComboBox4.Text)
+                            upd_cmd.Parameters.AddWithValue("@BOX_1", frm.TextBox5.Text)
+                            upd_cmd.Parameters.AddWithValue("@BOX_2", frm.TextBox6.Text)
+                            upd_cmd.Parameters.AddWithValue("@LIST_1", frm.ComboBox5.Text)
+                            upd_cmd.Parameters.AddWithValue("@LIST_2", frm.ComboBox6.Text)
+                            upd_cmd.Parameters.AddWithValue("@COUNTRY", frm.ComboBox29.Text)
                             If frm.imgClient2.Visible = True Then
                                 Dim m As New MemoryStream
                                 ' A visible imgClient2 must hold an image. Calling Save on Nothing
@@ -166,7 +166,7 @@ Partial Module Common
                                 Dim b As Byte() = m.ToArray
                                 ' @photo has to be added before @photo2 because PHOTO_1 comes
                                 ' before PHOTO_2 in the statement.
-                                del_cmd.Parameters.Add("@photo", OleDbType.Binary).Value = b
+                                upd_cmd.Parameters.Add("@photo", OleDbType.Binary).Value = b
                                 ' The size check comes before the image is cached, so a rejected
                                 ' image changes neither the database nor profilearray. Exit
                                 ' Function here returns False. The limit is 1000000 bytes,
@@ -188,7 +188,7 @@ Partial Module Common
                                 Dim m2 As New MemoryStream
                                 frm.PictureBox2.Image.Save(m2, System.Drawing.Imaging.ImageFormat.Jpeg)
                                 Dim b2 As Byte() = m2.ToArray
-                                del_cmd.Parameters.Add("@photo2", OleDbType.Binary).Value = b2
+                                upd_cmd.Parameters.Add("@photo2", OleDbType.Binary).Value = b2
                                 If profileCount > 1 Then
                                     Dim cnt As Integer = CInt(frm.Label12.Text.Trim.Split(" ")(0).TrimStart("(").Trim) - 1
                                     profilearray(cnt).Image2 = b2
@@ -197,9 +197,9 @@ Partial Module Common
                             ' MEMBER_ID is added last because the WHERE clause holds the last
                             ' placeholder. A non-numeric txtID makes CInt throw, and the method
                             ' returns False.
-                            del_cmd.Parameters.Add("@MEMBER_ID", OleDbType.Integer).Value = CInt(frm.txtID.Text.Trim)
+                            upd_cmd.Parameters.Add("@MEMBER_ID", OleDbType.Integer).Value = CInt(frm.txtID.Text.Trim)
                             Try
-                                Dim cnt2 As Integer = del_cmd.ExecuteNonQuery()
+                                Dim cnt2 As Integer = upd_cmd.ExecuteNonQuery()
                                 ' A count of zero means no row has this MEMBER_ID. The entry is
                                 ' then tried as a new member instead of being reported as a failed
                                 ' save.
@@ -398,51 +398,51 @@ Partial Module Common
 
                                 ' SqlClient binds parameters by name, so their order does not
                                 ' matter here, unlike in the OLE DB branch.
-                                Dim del_cmd As New SqlClient.SqlCommand(photosql, cn)
-                                del_cmd.Parameters.AddWithValue("@AUX_ID", frm.TextBox40.Text.Trim)
-                                del_cmd.Parameters.AddWithValue("@LNAME", frm.txtLname.Text.Trim)
-                                del_cmd.Parameters.AddWithValue("@FNAME", frm.txtFname.Text.Trim)
+                                Dim upd_cmd As New SqlClient.SqlCommand(photosql, cn)
+                                upd_cmd.Parameters.AddWithValue("@AUX_ID", frm.TextBox40.Text.Trim)
+                                upd_cmd.Parameters.AddWithValue("@LNAME", frm.txtLname.Text.Trim)
+                                upd_cmd.Parameters.AddWithValue("@FNAME", frm.txtFname.Text.Trim)
                                 If frm.txtDob.Text.Trim <> "/  /" Then
-                                    del_cmd.Parameters.Add("@DOB", SqlDbType.DateTime).Value = Convert.ToDateTime(frm.txtDob.Text.Trim)
+                                    upd_cmd.Parameters.Add("@DOB", SqlDbType.DateTime).Value = Convert.ToDateTime(frm.txtDob.Text.Trim)
                                 End If
-                                del_cmd.Parameters.Add("@ENROLL_DATE", SqlDbType.DateTime).Value = Convert.ToDateTime(frm.MaskedTextBox3.Text.Trim)
-                                del_cmd.Parameters.AddWithValue("@MEMBER_AUTH", frm.ComboBox10.Text)
-                                del_cmd.Parameters.AddWithValue("@MI", frm.TextBox24.Text)
-                                del_cmd.Parameters.AddWithValue("@GENDER", frm.ComboBox7.Text)
-                                del_cmd.Parameters.AddWithValue("@ADDRESS1", frm.TextBox8.Text)
-                                del_cmd.Parameters.AddWithValue("@ADDRESS2", frm.TextBox9.Text)
-                                del_cmd.Parameters.AddWithValue("@CITY", frm.TextBox10.Text)
-                                del_cmd.Parameters.AddWithValue("@STATE", frm.TextBox11.Text)
-                                del_cmd.Parameters.AddWithValue("@ZIP", frm.TextBox12.Text)
-                                del_cmd.Parameters.AddWithValue("@HOME_PHONE", frm.TextBox23.Text)
-                                del_cmd.Parameters.AddWithValue("@ALT_PHONE", frm.TextBox25.Text)
-                                del_cmd.Parameters.AddWithValue("@WORK_PHONE", frm.TextBox27.Text)
-                                del_cmd.Parameters.AddWithValue("@WORK_EXT", frm.TextBox29.Text)
-                                del_cmd.Parameters.AddWithValue("@EMER_CONTACT", frm.TextBox28.Text)
-                                del_cmd.Parameters.AddWithValue("@CLASS", frm.ComboBox8.Text)
-                                del_cmd.Parameters.AddWithValue("@EMAIL", frm.TextBox26.Text)
-                                del_cmd.Parameters.AddWithValue("@COMPANY_NAME", frm.TextBox7.Text)
-                                del_cmd.Parameters.AddWithValue("@NOTES", frm.RichTextBox1.Text)
-                                del_cmd.Parameters.Add("@EXP_DATE", SqlDbType.DateTime).Value = Convert.ToDateTime(frm.MaskedTextBox2.Text.Trim)
-                                del_cmd.Parameters.AddWithValue("@DRIVERS_LICENSE", frm.TextBox3.Text)
-                                del_cmd.Parameters.AddWithValue("@SOCIAL_SECURITY", frm.TextBox4.Text)
-                                del_cmd.Parameters.AddWithValue("@CAR_MAKE", frm.TextBox19.Text)
-                                del_cmd.Parameters.AddWithValue("@CAR_MODEL", frm.TextBox18.Text)
-                                del_cmd.Parameters.AddWithValue("@CAR_YEAR", frm.TextBox17.Text)
-                                del_cmd.Parameters.AddWithValue("@CAR_COLOR", frm.TextBox16.Text)
-                                del_cmd.Parameters.AddWithValue("@CAR_LICENSE", frm.TextBox20.Text)
-                                del_cmd.Parameters.AddWithValue("@CUSTOM_1", frm.ComboBox3.Text)
-                                del_cmd.Parameters.AddWithValue("@CUSTOM_2", frm.ComboBox4.Text)
-                                del_cmd.Parameters.AddWithValue("@BOX_1", frm.TextBox5.Text)
-                                del_cmd.Parameters.AddWithValue("@BOX_2", frm.TextBox6.Text)
-                                del_cmd.Parameters.AddWithValue("@LIST_1", frm.ComboBox5.Text)
-                                del_cmd.Parameters.AddWithValue("@LIST_2", frm.ComboBox6.Text)
-                                del_cmd.Parameters.AddWithValue("@COUNTRY", frm.ComboBox29.Text)
+                                upd_cmd.Parameters.Add("@ENROLL_DATE", SqlDbType.DateTime).Value = Convert.ToDateTime(frm.MaskedTextBox3.Text.Trim)
+                                upd_cmd.Parameters.AddWithValue("@MEMBER_AUTH", frm.ComboBox10.Text)
+                                upd_cmd.Parameters.AddWithValue("@MI", frm.TextBox24.Text)
+                                upd_cmd.Parameters.AddWithValue("@GENDER", frm.ComboBox7.Text)
+                                upd_cmd.Parameters.AddWithValue("@ADDRESS1", frm.TextBox8.Text)
+                                upd_cmd.Parameters.AddWithValue("@ADDRESS2", frm.TextBox9.Text)
+                                upd_cmd.Parameters.AddWithValue("@CITY", frm.TextBox10.Text)
+                                upd_cmd.Parameters.AddWithValue("@STATE", frm.TextBox11.Text)
+                                upd_cmd.Parameters.AddWithValue("@ZIP", frm.TextBox12.Text)
+                                upd_cmd.Parameters.AddWithValue("@HOME_PHONE", frm.TextBox23.Text)
+                                upd_cmd.Parameters.AddWithValue("@ALT_PHONE", frm.TextBox25.Text)
+                                upd_cmd.Parameters.AddWithValue("@WORK_PHONE", frm.TextBox27.Text)
+                                upd_cmd.Parameters.AddWithValue("@WORK_EXT", frm.TextBox29.Text)
+                                upd_cmd.Parameters.AddWithValue("@EMER_CONTACT", frm.TextBox28.Text)
+                                upd_cmd.Parameters.AddWithValue("@CLASS", frm.ComboBox8.Text)
+                                upd_cmd.Parameters.AddWithValue("@EMAIL", frm.TextBox26.Text)
+                                upd_cmd.Parameters.AddWithValue("@COMPANY_NAME", frm.TextBox7.Text)
+                                upd_cmd.Parameters.AddWithValue("@NOTES", frm.RichTextBox1.Text)
+                                upd_cmd.Parameters.Add("@EXP_DATE", SqlDbType.DateTime).Value = Convert.ToDateTime(frm.MaskedTextBox2.Text.Trim)
+                                upd_cmd.Parameters.AddWithValue("@DRIVERS_LICENSE", frm.TextBox3.Text)
+                                upd_cmd.Parameters.AddWithValue("@SOCIAL_SECURITY", frm.TextBox4.Text)
+                                upd_cmd.Parameters.AddWithValue("@CAR_MAKE", frm.TextBox19.Text)
+                                upd_cmd.Parameters.AddWithValue("@CAR_MODEL", frm.TextBox18.Text)
+                                upd_cmd.Parameters.AddWithValue("@CAR_YEAR", frm.TextBox17.Text)
+                                upd_cmd.Parameters.AddWithValue("@CAR_COLOR", frm.TextBox16.Text)
+                                upd_cmd.Parameters.AddWithValue("@CAR_LICENSE", frm.TextBox20.Text)
+                                upd_cmd.Parameters.AddWithValue("@CUSTOM_1", frm.ComboBox3.Text)
+                                upd_cmd.Parameters.AddWithValue("@CUSTOM_2", frm.ComboBox4.Text)
+                                upd_cmd.Parameters.AddWithValue("@BOX_1", frm.TextBox5.Text)
+                                upd_cmd.Parameters.AddWithValue("@BOX_2", frm.TextBox6.Text)
+                                upd_cmd.Parameters.AddWithValue("@LIST_1", frm.ComboBox5.Text)
+                                upd_cmd.Parameters.AddWithValue("@LIST_2", frm.ComboBox6.Text)
+                                upd_cmd.Parameters.AddWithValue("@COUNTRY", frm.ComboBox29.Text)
                                 If frm.imgClient2.Visible = True Then
                                     Dim m As New MemoryStream
                                     frm.imgClient2.Image.Save(m, System.Drawing.Imaging.ImageFormat.Jpeg)
                                     Dim b As Byte() = m.ToArray
-                                    del_cmd.Parameters.Add("@photo", SqlDbType.Binary).Value = b
+                                    upd_cmd.Parameters.Add("@photo", SqlDbType.Binary).Value = b
                                     ' Same rule as in the Access branch: when this check fails,
                                     ' nothing is executed or cached, and the method returns False.
                                     If b.Length > 1000000 Then
@@ -458,15 +458,15 @@ Partial Module Common
                                     Dim m2 As New MemoryStream
                                     frm.PictureBox2.Image.Save(m2, System.Drawing.Imaging.ImageFormat.Jpeg)
                                     Dim b2 As Byte() = m2.ToArray
-                                    del_cmd.Parameters.Add("@photo2", SqlDbType.Binary).Value = b2
+                                    upd_cmd.Parameters.Add("@photo2", SqlDbType.Binary).Value = b2
                                     If profileCount > 1 Then
                                         Dim cnt As Integer = CInt(frm.Label12.Text.Trim.Split(" ")(0).TrimStart("(").Trim) - 1
                                         profilearray(cnt).Image2 = b2
                                     End If
                                 End If
-                                del_cmd.Parameters.Add("@MEMBER_ID", SqlDbType.Int).Value = CInt(frm.txtID.Text.Trim)
+                                upd_cmd.Parameters.Add("@MEMBER_ID", SqlDbType.Int).Value = CInt(frm.txtID.Text.Trim)
                                 Try
-                                    Dim cnt2 As Integer = del_cmd.ExecuteNonQuery()
+                                    Dim cnt2 As Integer = upd_cmd.ExecuteNonQuery()
                                     If cnt2 > 0 Then
                                         ret = True
                                         If profileCount > 1 Then
